@@ -1,0 +1,2 @@
+Namespace DevExpress.Xpo
+End Namespace
