@@ -25,6 +25,12 @@ Module Module1
         None = &H0
         HighResolution = &H1
         UseMinPassSetting = &H2
+        ' Bit 0 as the readers take it: values stored times 256, SNR shown in decibels with one
+        ' decimal. Bit 1: the amplitude pass criterion (MinPassSetting) applies. Transferred tests
+        ' get both (Flags = 3).
+        Amplified = &H1
+        SignalToNoiseRatioDecibels = &H1
+        Metric = &H2
     End Enum
     Enum InputState
         Waiting

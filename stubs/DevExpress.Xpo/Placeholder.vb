@@ -1,2 +1,0 @@
-Namespace DevExpress.Xpo
-End Namespace
