@@ -4,6 +4,6 @@ set -euo pipefail
 cd "$(dirname "$0")"
 export MONO_IOMAP=all
 if [ -z "${DISPLAY:-}" ]; then
-  exec xvfb-run -a dotnet test ExpressDB.sln
+  exec timeout 1800 xvfb-run -a dotnet test ExpressDB.sln
 fi
-exec dotnet test ExpressDB.sln
+exec timeout 1800 dotnet test ExpressDB.sln

@@ -88,7 +88,7 @@ Public Class AssignTestToPatient
             .ForceInitialize()
             cols.ColumnByFieldName("TestDate").Caption = TestDateAndTime
             cols.ColumnByFieldName("TestNumber").Caption = TestNumber
-            cols.ColumnByFieldName("Tester").Caption = Tester
+            cols.ColumnByFieldName("Tester").Caption = Resources.Tester
             cols.ColumnByFieldName("ProtocolName").Caption = ProtocolName
             cols.ColumnByFieldName("Ear").Caption = Ear
             cols.ColumnByFieldName("InstrumentSerial").Caption = InstrumentSerial

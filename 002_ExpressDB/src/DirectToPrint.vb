@@ -419,7 +419,7 @@ Public Class DirectToPrint
                                 Dim msg = ""
                                 Dim TranslatedMessage = ""
 
-                                If DTPMode = DirectToPrintMode.DirectToPDF Then
+                                If DTPMode = DirectToPrinterMode.PDF Then
                                     report = New XtraReport1
                                     ApplyReportBranding(report)
                                     report.DataSource = NewTests
@@ -433,7 +433,7 @@ Public Class DirectToPrint
                                     Else
                                         PrintToPDF(test0, PatientName, msg, report)
                                     End If
-                                ElseIf DTPMode = DirectToPrintMode.DirectToPrinter Then
+                                ElseIf DTPMode = DirectToPrinterMode.Printer Then
                                     report = New XtraReport1
                                     ApplyReportBranding(report)
                                     report.DataSource = NewTests
@@ -527,7 +527,7 @@ Public Class DirectToPrint
             PatientName = String.Empty
         End If
 
-        If PrintSaveMode = 1 And (MainForm.PromptForName Or DTPMode = DirectToPrintMode.DirectToPDF) Then
+        If PrintSaveMode = 1 And (MainForm.PromptForName Or DTPMode = DirectToPrinterMode.PDF) Then
             ' AllowHtmlText is a shared setting, so it stays on for later message boxes.
             DevExpress.XtraEditors.XtraMessageBox.AllowHtmlText = True
             DTPNotification.SuspendTimer()
@@ -540,7 +540,7 @@ Public Class DirectToPrint
 
         ' Printer and label modes ask for a name only when PromptForName is set. PDF mode
         ' always asks, because the name goes into the file name.
-        If DTPMode = DirectToPrintMode.EmbeddedLabelPrinter Or DTPMode = DirectToPrintMode.DirectToPrinter Then
+        If DTPMode = DirectToPrinterMode.LabelPrinter Or DTPMode = DirectToPrinterMode.Printer Then
             If Not MainForm.PromptForName Then
                 Return DialogResult.OK
             End If
@@ -566,7 +566,7 @@ Public Class DirectToPrint
         End If
 
         If Not report2 Is Nothing Then
-            If DTPMode = DirectToPrintMode.EmbeddedLabelPrinter Then
+            If DTPMode = DirectToPrinterMode.LabelPrinter Then
                 ' The embedded label printer limits the name to 35 characters.
                 dialog.TextEdit1.Properties.MaxLength = 35 ' see also 'Properties' for XrLName
             End If

@@ -261,7 +261,7 @@ Partial Public Class MainForm
                 iUseDefaultPDFFileName.Down = DTPUseDefaultPDFFileName
 
                 iPDFExportFolder.Enabled = True
-            Case DirectToPrinterMode.SpecificPrinter
+            Case DirectToPrinterMode.Printer
                 iViewPDF.Enabled = False
 
                 iShowBoysTownNorms.Enabled = True
@@ -355,10 +355,10 @@ Partial Public Class MainForm
         End Try
         ' Keeps the mode in range: anything negative, or at InvalidPrinter and above, falls back
         ' to PDF.
-        If DTPMode >= DirectToPrinterMode.InvalidPrinter Or DTPMode < 0 Then DTPMode = DirectToPrinterMode.PDF
+        If DTPMode >= DirectToPrinterMode.Invalid Or DTPMode < 0 Then DTPMode = DirectToPrinterMode.PDF
         ' Exactly one of the three mode buttons is pressed, and it matches DTPMode after the range
         ' check.
-        If DTPMode = DirectToPrinterMode.SpecificPrinter Then
+        If DTPMode = DirectToPrinterMode.Printer Then
             iUseDefaultPrinter.Down = True
         ElseIf DTPMode = DirectToPrinterMode.LabelPrinter Then
             iUseLabelPrinter.Down = True
@@ -375,7 +375,7 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub iUseDefaultPrinter_ItemClick(sender As Object, e As ItemClickEventArgs) Handles iUseDefaultPrinter.ItemClick, iUseLabelPrinter.ItemClick
         If e.Item.Name = "iUseDefaultPrinter" Then
-            DTPMode = DirectToPrinterMode.SpecificPrinter
+            DTPMode = DirectToPrinterMode.Printer
         Else
             Dim frmA As New PrintDialog
             Dim qq As PrinterSettings = My.Settings.ActiveLabelPrinterSettings()

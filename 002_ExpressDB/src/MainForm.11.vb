@@ -223,6 +223,12 @@ Partial Public Class MainForm
         gv.FocusedColumn = gv.Columns.ColumnByFieldName("LastName")
     End Sub
 
+    Private Sub GridViewTests_LostFocus(sender As Object, e As EventArgs) Handles GridViewTests.LostFocus
+        ' Force the focused column to be the test date
+        Dim gv As GridView = GridControlTests.MainView
+        gv.FocusedColumn = gv.Columns.ColumnByFieldName("TestDate")
+    End Sub
+
     Private Sub GridViewPatients_CustomDrawCell(sender As Object, e As RowCellCustomDrawEventArgs) Handles GridViewPatients.CustomDrawCell
         ' This subroutine directs a patients grid to draw the cells with appropriate colors.
         ' A selected row keeps its default appearance, the row the mouse is hovering over

@@ -13,7 +13,7 @@ Partial Class MainForm
     Friend WithEvents iNames As DevExpress.XtraBars.BarButtonItem
     Friend WithEvents iPhysicians As DevExpress.XtraBars.BarButtonItem
     Friend WithEvents iReportHeaders As DevExpress.XtraBars.BarButtonItem
-    Private WithEvents imgGSI As DevExpress.Utils.ImageCollection
+    Private WithEvents imgIXTADOR As DevExpress.Utils.ImageCollection
     Private WithEvents ribbonStatusBar As DevExpress.XtraBars.Ribbon.RibbonStatusBar
     Friend WithEvents iCommPort As DevExpress.XtraBars.BarEditItem
     Friend WithEvents iExportNewHT As DevExpress.XtraBars.BarButtonItem

@@ -36,17 +36,6 @@ Imports DevExpress.XtraSpreadsheet.Commands
 
 Partial Public Class MainForm : Inherits DevExpress.XtraBars.Ribbon.RibbonForm
 
-    Enum PatientIdentifierType
-        LastName
-        FirstName
-        SSN
-        PatientID
-        TesterID
-        Gender
-        Race
-        localID
-    End Enum
-
     Private Sub MainForm_Load(sender As Object, e As EventArgs) Handles Me.Load
         iAddTests.Caption = "Add " & NEW_PATIENTS & " new patients"
         PopulateLanguageList2
@@ -112,10 +101,10 @@ Partial Public Class MainForm : Inherits DevExpress.XtraBars.Ribbon.RibbonForm
             LogException(ex, True)
         End Try
         gCommPortname = My.Computer.Registry.GetValue(ProductRegistryKey, "CommPort", Nothing)
-        AddHandler MSComm1.ErrorReceived, AddressOf BinaryTransfer.SerialErrorReceivedEventHandler1
+        AddHandler MSComm1.ErrorReceived, BinaryTransfer.SerialErrorReceivedEventHandler1
         MSComm1.Parity = Parity.None
         MSComm1.DataBits = 8
-        MSComm1.DiscardNull = False
+        ' DiscardNull keeps its default, False: Mono's SerialPort cannot set it.
         ' The port name is set only when one was saved; otherwise MSComm1 keeps its designer
         ' default.
         If Not String.IsNullOrEmpty(gCommPortname) Then

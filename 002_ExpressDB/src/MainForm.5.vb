@@ -399,7 +399,7 @@ Partial Public Class MainForm
 
     End Sub
 
-    Private Sub MainForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub MainForm_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         ' The exclusive IO is released only when it was acquired at startup.
         If DirectToPrinter And Not DTPCouldNotAcquireIO Then
             ReleaseExclusiveIO()

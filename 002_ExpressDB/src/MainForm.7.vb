@@ -15,8 +15,6 @@ Imports DevExpress.XtraReports.Parameters
 Partial Public Class MainForm
     Inherits DevExpress.XtraBars.Ribbon.RibbonForm
 
-    Private Const NEW_PATIENTS As UInt32 = 10000
-
 
     Private Sub AddPatients()
         Try

@@ -439,9 +439,10 @@ InvalidValue:
     End Sub
 
     Private Function IndexExists(ByVal dal As SimpleDataLayer, ByVal Index As String, ByVal Table As String) As Boolean
-        Dim connection As OleDbConnection = DirectCast(dal.Connection, OleDbConnection)
+        Dim connection As OleDbConnection = TryCast(dal.Connection, OleDbConnection)
+        ' A data layer with no OLE DB connection holds no older Access index.
+        If connection Is Nothing Then Return False
         ' The OLE DB Indexes restrictions are catalog, schema, index name, type and table name.
-        ' The Connection must be an OleDbConnection or the cast throws.
         Dim dt As DataTable = connection.GetOleDbSchemaTable(OleDb.OleDbSchemaGuid.Indexes, New Object() {Nothing, Nothing, Index, Nothing, Table})
         Return dt.Rows.Count <> 0
     End Function

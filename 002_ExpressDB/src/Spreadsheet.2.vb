@@ -21,9 +21,6 @@ Partial Public Class Spreadsheet
 
     Private Const SECRET As String = "<sheet-protection-password>"
     Private HighColumnIndex As Integer
-    Public h2 As String
-    Public h3 As String
-    Public h4 As String
 
     Private Shared LastColumnIndex As Integer
 

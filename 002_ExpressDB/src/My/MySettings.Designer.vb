@@ -178,24 +178,24 @@ Namespace My
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0, 0")>  _
-        Public Property GSIPreviewLocation() As Global.System.Drawing.Point
+        Public Property IXTADORPreviewLocation() As Global.System.Drawing.Point
             Get
-                Return CType(Me("GSIPreviewLocation"),Global.System.Drawing.Point)
+                Return CType(Me("IXTADORPreviewLocation"),Global.System.Drawing.Point)
             End Get
             Set
-                Me("GSIPreviewLocation") = value
+                Me("IXTADORPreviewLocation") = value
             End Set
         End Property
         
         <Global.System.Configuration.UserScopedSettingAttribute(),  _
          Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
          Global.System.Configuration.DefaultSettingValueAttribute("0, 0")>  _
-        Public Property GSIPreviewSize() As Global.System.Drawing.Size
+        Public Property IXTADORPreviewSize() As Global.System.Drawing.Size
             Get
-                Return CType(Me("GSIPreviewSize"),Global.System.Drawing.Size)
+                Return CType(Me("IXTADORPreviewSize"),Global.System.Drawing.Size)
             End Get
             Set
-                Me("GSIPreviewSize") = value
+                Me("IXTADORPreviewSize") = value
             End Set
         End Property
         
@@ -222,4 +222,20 @@ Namespace My
             End Set
         End Property
     End Class
+End Namespace
+
+Namespace My
+
+    <Global.Microsoft.VisualBasic.HideModuleNameAttribute(),  _
+     Global.System.Diagnostics.DebuggerNonUserCodeAttribute(),  _
+     Global.System.Runtime.CompilerServices.CompilerGeneratedAttribute()>  _
+    Friend Module MySettingsProperty
+
+        <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")>  _
+        Friend ReadOnly Property Settings() As Global.ExpressDB.My.MySettings
+            Get
+                Return Global.ExpressDB.My.MySettings.Default
+            End Get
+        End Property
+    End Module
 End Namespace

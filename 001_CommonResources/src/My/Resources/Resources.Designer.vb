@@ -112,6 +112,13 @@ Namespace My.Resources
 			End Get
 		End Property
 		
+		Public ReadOnly Property BelvonoRenbevio_CMYK_small() As System.Drawing.Bitmap
+			Get
+				Dim obj As Object = ResourceManager.GetObject("BelvonoRenbevio_CMYK_small", resourceCulture)
+				Return CType(obj,System.Drawing.Bitmap)
+			End Get
+		End Property
+		
 		Public ReadOnly Property BirthOrder() As String
 			Get
 				Return ResourceManager.GetString("BirthOrder", resourceCulture)

@@ -1,0 +1,13 @@
+#!/usr/bin/env bash
+# Builds the program and starts it under Mono, inside xvfb-run where there is no display.
+# Linux lacks the Windows variables the program reads: they point it at this user's home.
+set -euo pipefail
+cd "$(dirname "$0")"
+dotnet build 002_ExpressDB/src/ExpressDB.vbproj -nologo -v q
+export MONO_IOMAP=all HOMEDRIVE= HOMEPATH="$HOME"
+export TEMP="${TEMP:-/tmp}" APPDATA="${APPDATA:-$HOME/.config}"
+run=(mono 002_ExpressDB/src/bin/Debug/net48/ExpressDB.exe "$@")
+if [ -z "${DISPLAY:-}" ]; then
+  exec xvfb-run -a "${run[@]}"
+fi
+exec "${run[@]}"

@@ -1,0 +1,198 @@
+' Stands in for DevExpress.XtraEditors.Controls and DevExpress.XtraEditors.Mask (DevExpress.XtraEditors.dll):
+' editor buttons, item collections, the changing/spin arguments and the enums the editors use.
+Imports System.ComponentModel
+
+Namespace DevExpress.XtraEditors.Controls
+
+    Public Enum ButtonPredefines
+        Glyph = 0
+        Close = 1
+        Right = 2
+        Left = 3
+        Up = 4
+        Down = 5
+        Ellipsis = 6
+        Combo = 7
+        Delete = 8
+        OK = 9
+        Plus = 10
+        Minus = 11
+        Redo = 12
+        Undo = 13
+        SpinUp = 14
+        SpinDown = 15
+        SpinLeft = 16
+        SpinRight = 17
+        DropDown = 18
+        Clear = 19
+        Search = 20
+    End Enum
+
+    Public Enum TextEditStyles
+        Standard = 0
+        DisableTextEditor = 1
+        HideTextEditor = 2
+    End Enum
+
+    Public Enum EditValueChangedFiringMode
+        [Default] = 0
+        Buffered = 1
+    End Enum
+
+    Public Enum BorderStyles
+        [Default] = 0
+        NoBorder = 1
+        Simple = 2
+        Flat = 3
+        HotFlat = 4
+        UltraFlat = 5
+        Style3D = 6
+        Office2003 = 7
+    End Enum
+
+    ''' <summary>A button of a button edit (drop-down arrow, ellipsis and the like).</summary>
+    Public Class EditorButton
+        Public Sub New()
+            Me.New(ButtonPredefines.Ellipsis)
+        End Sub
+
+        Public Sub New(kind As ButtonPredefines)
+            Me.Kind = kind
+        End Sub
+
+        Public Property Kind As ButtonPredefines
+    End Class
+
+    Public Class EditorButtonCollection
+        Inherits System.Collections.ObjectModel.Collection(Of EditorButton)
+
+        Public Sub AddRange(buttons As EditorButton())
+            For Each b As EditorButton In buttons
+                Add(b)
+            Next
+        End Sub
+    End Class
+
+    ''' <summary>Arguments of EditValueChanging: the handler may cancel or replace the new value.</summary>
+    Public Class ChangingEventArgs
+        Inherits CancelEventArgs
+
+        Public Sub New(oldValue As Object, newValue As Object)
+            Me.OldValue = oldValue
+            Me.NewValue = newValue
+        End Sub
+
+        Public ReadOnly Property OldValue As Object
+        Public Property NewValue As Object
+    End Class
+
+    Public Delegate Sub ChangingEventHandler(sender As Object, e As ChangingEventArgs)
+
+    ''' <summary>Arguments of Spin (the mouse wheel stepping through values); Handled stops the step.</summary>
+    Public Class SpinEventArgs
+        Inherits EventArgs
+
+        Public Property Handled As Boolean
+    End Class
+
+    Public Delegate Sub SpinEventHandler(sender As Object, e As SpinEventArgs)
+
+    ''' <summary>An entry of an image combo box: what it shows and the value it stands for.</summary>
+    Public Class ImageComboBoxItem
+        Public Sub New(description As String, value As Object, imageIndex As Integer)
+            Me.Description = description
+            Me.Value = value
+            Me.ImageIndex = imageIndex
+        End Sub
+
+        Public Property Description As String
+        Public Property Value As Object
+        Public Property ImageIndex As Integer = -1
+
+        Public Overrides Function ToString() As String
+            Return If(Description, "")
+        End Function
+    End Class
+
+    ''' <summary>Items of a combo box; raises Changed so the editors that show them can refresh.</summary>
+    Public Class ComboBoxItemCollection
+        Inherits System.Collections.ObjectModel.Collection(Of Object)
+
+        Public Event Changed As EventHandler
+
+        Public Overloads Function Add(item As Object) As Integer
+            MyBase.Add(item)
+            Return Count - 1
+        End Function
+
+        Protected Overrides Sub InsertItem(index As Integer, item As Object)
+            MyBase.InsertItem(index, item)
+            RaiseEvent Changed(Me, EventArgs.Empty)
+        End Sub
+
+        Protected Overrides Sub RemoveItem(index As Integer)
+            MyBase.RemoveItem(index)
+            RaiseEvent Changed(Me, EventArgs.Empty)
+        End Sub
+
+        Protected Overrides Sub ClearItems()
+            MyBase.ClearItems()
+            RaiseEvent Changed(Me, EventArgs.Empty)
+        End Sub
+
+        Protected Overrides Sub SetItem(index As Integer, item As Object)
+            MyBase.SetItem(index, item)
+            RaiseEvent Changed(Me, EventArgs.Empty)
+        End Sub
+    End Class
+
+    ''' <summary>Items of an image combo box.</summary>
+    Public Class ImageComboBoxItemCollection
+        Inherits ComboBoxItemCollection
+
+        Default Public Shadows Property Item(index As Integer) As ImageComboBoxItem
+            Get
+                Return CType(MyBase.Item(index), ImageComboBoxItem)
+            End Get
+            Set(value As ImageComboBoxItem)
+                MyBase.Item(index) = value
+            End Set
+        End Property
+
+        Public Overloads Function Add(item As ImageComboBoxItem) As Integer
+            Return MyBase.Add(item)
+        End Function
+
+        ''' <summary>The first item whose Value equals value, or Nothing.</summary>
+        Public Function GetItem(value As Object) As ImageComboBoxItem
+            For Each o As Object In Me
+                Dim i As ImageComboBoxItem = CType(o, ImageComboBoxItem)
+                If Object.Equals(i.Value, value) Then Return i
+                If i.Value IsNot Nothing AndAlso value IsNot Nothing AndAlso i.Value.ToString() = value.ToString() AndAlso i.Value.GetType() IsNot value.GetType() Then Return i
+            Next
+            Return Nothing
+        End Function
+    End Class
+
+End Namespace
+
+Namespace DevExpress.XtraEditors.Mask
+
+    Public Enum MaskType
+        None = 0
+        DateTime = 1
+        DateTimeAdvancingCaret = 2
+        Numeric = 3
+        RegEx = 4
+        Regular = 5
+        Simple = 6
+        Custom = 7
+    End Enum
+
+    ''' <summary>An editor's input mask; EditMask also serves as its display format.</summary>
+    Public Class MaskProperties
+        Public Property MaskType As MaskType
+        Public Property EditMask As String = ""
+    End Class
+
+End Namespace

@@ -1,0 +1,70 @@
+Imports System.IO
+Imports Microsoft.Win32
+Imports Xunit
+Imports DevExpress.Xpo
+Imports DevExpress.Xpo.DB
+Imports ExpressDB
+
+' The forms share Module1's state, so no two tests run at once.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
+' Jobs 1 and 2: the start opens the database in the user's home, creating it when missing, and
+' closing keeps the preferences for the next start.
+Public Class StartTests
+    Implements IDisposable
+
+    Private ReadOnly home As String = Path.Combine(Path.GetTempPath(), "StartTests_" & Guid.NewGuid().ToString("N"))
+
+    Public Sub New()
+        Directory.CreateDirectory(home)
+        Environment.SetEnvironmentVariable("HOMEDRIVE", Path.GetPathRoot(home))
+        Environment.SetEnvironmentVariable("HOMEPATH", home.Substring(Path.GetPathRoot(home).Length))
+        ' What MyApplication_Startup sets, under a registry key of the test's own.
+        BrandedProductName = "ExpressDB Tests"
+        ProductRegistryKey = "HKEY_CURRENT_USER\Software\ExpressDB Tests\" & Path.GetFileName(home)
+        CurrentUICulturePrefixDirectory = Path.Combine(home, "en") & "\"
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Registry.CurrentUser.DeleteSubKeyTree("Software\ExpressDB Tests\" & Path.GetFileName(home), False)
+        Directory.Delete(home, True)
+    End Sub
+
+    Private Shared Function StartMainForm() As MainForm
+        Dim form As New MainForm()
+        form.Show()
+        Application.DoEvents()
+        Return form
+    End Function
+
+    <Fact>
+    Public Sub Start_CreatesDatabase_AndClose_KeepsPreferencesForTheNextStart()
+        Dim form = StartMainForm()
+        Dim database = Path.Combine(home, "WA_Patient.mdb")
+        Assert.True(File.Exists(database))
+        Dim databaseId = MainForm.g_UNIQUE_DATABASE_ID
+        Dim toDispose As IDisposable() = Nothing
+        Using session As New Session(XpoDefault.GetDataLayer(AccessConnectionProvider.GetConnectionString(database), Nothing, AutoCreateOption.None, toDispose))
+            Dim unnamed = session.GetObjectByKey(Of Patient)(MainForm.g_NO_NAME_OID)
+            Assert.True(unnamed.UnNamed)
+            Assert.Equal(databaseId, CType(session.FindObject(GetType(DatabaseID), Nothing), DatabaseID).UniqueIdentifierID)
+        End Using
+        Assert.Equal(1, form.XpCollPatients.Count)
+
+        form.iPrintOnePerPage.PerformClick()
+        form.Close()
+        Assert.True(File.Exists(Path.Combine(home, "en", "LayoutControl1.xml")))
+        Assert.Equal(1, Registry.GetValue(ProductRegistryKey, "PrintOnePerPage", 0))
+        Assert.Equal(0, Registry.GetValue(ProductRegistryKey, "PromptForName", 1))
+        Assert.Equal(database, Registry.GetValue(ProductRegistryKey, "CurrentDatabaseFileName", "").Replace("\", "/"))
+
+        ' The program's end releases its hold on the database.
+        DBLockFileStream.Close()
+
+        form = StartMainForm()
+        Assert.True(form.PrintOnePerPage)
+        Assert.Equal(databaseId, MainForm.g_UNIQUE_DATABASE_ID)
+        form.Close()
+        DBLockFileStream.Close()
+    End Sub
+End Class
