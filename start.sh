@@ -3,6 +3,8 @@
 # Linux lacks the Windows variables the program reads: they point it at this user's home.
 set -euo pipefail
 cd "$(dirname "$0")"
+# The serial line's stand-in, so that Mono's SerialPort opens the simulated instrument's port.
+export LD_PRELOAD="$(stubs/ptyserial/build.sh)"
 dotnet build 002_ExpressDB/src/ExpressDB.vbproj -nologo -v q
 export MONO_IOMAP=all HOMEDRIVE= HOMEPATH="$HOME"
 export TEMP="${TEMP:-/tmp}" APPDATA="${APPDATA:-$HOME/.config}"

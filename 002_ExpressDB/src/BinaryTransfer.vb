@@ -509,7 +509,7 @@ Partial Module BinaryTransfer
             If FirstNameArray(TestResultObject.NamePointer).Length > 0 Then
                 TestResultObject.PatientIdentifier2 = FirstNameArray(TestResultObject.NamePointer)
             End If
-            If LastNameArray(TestResultObject.NamePointer).Length > 0 Then
+            If Len(LastNameArray(TestResultObject.NamePointer)) > 0 Then
                 TestResultObject.PatientIdentifier1 = LastNameArray(TestResultObject.NamePointer)
             End If
             If Not DateOfBirthArray(TestResultObject.NamePointer) Is Nothing Then
