@@ -88,6 +88,7 @@ Partial Class ImportColumSelector
         Me.colUserSuppliedColumnName.Name = "colUserSuppliedColumnName"
         Me.colUserSuppliedColumnName.Visible = True
         Me.colUserSuppliedColumnName.VisibleIndex = 0
+        Me.colUserSuppliedColumnName.Width = 200
         '
         'colLocalizedName
         '
@@ -96,6 +97,7 @@ Partial Class ImportColumSelector
         Me.colLocalizedName.Name = "colLocalizedName"
         Me.colLocalizedName.Visible = True
         Me.colLocalizedName.VisibleIndex = 1
+        Me.colLocalizedName.Width = 200
         '
         'LBDBItems
         '

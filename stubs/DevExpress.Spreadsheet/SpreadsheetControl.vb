@@ -1,7 +1,7 @@
 ' Stand-in for DevExpress.XtraSpreadsheet.SpreadsheetControl and the spreadsheet ribbon items
-' (DevExpress.XtraSpreadsheet, .UI): a control that holds a workbook, loads a .csv file, and shows
-' the active worksheet plainly (grid, values in their number formats, header styles, merged title
-' rows, conditional formats) with a tab per worksheet.
+' (DevExpress.XtraSpreadsheet, .UI): a control that holds a workbook, loads a .xlsx or .xls file
+' (through NPOI) or a .csv file, and shows the active worksheet plainly (grid, values in their
+' number formats, header styles, merged title rows, conditional formats) with a tab per worksheet.
 Imports System.Globalization
 Imports System.IO
 Imports DevExpress.Spreadsheet
@@ -20,40 +20,56 @@ Namespace DevExpress.XtraSpreadsheet
     End Class
 
     Public Class SpreadsheetControl
-        Inherits ScrollableControl
+        Inherits Control
 
-        Private Const RowHeight As Integer = 20, HeaderWidth As Integer = 40, TabHeight As Integer = 22
-        Private tabAreas As New List(Of KeyValuePair(Of Rectangle, Worksheet))
+        Private Const RowHeight As Integer = 20, HeaderWidth As Integer = 40, TabHeight As Integer = 24
+        Private _document As IWorkbook
+        ''' <summary>The active worksheet's cells, scrolled; the sheets' tabs below them.</summary>
+        Private ReadOnly sheetArea As New SheetArea With {.Dock = DockStyle.Fill}
+        Private ReadOnly tabStrip As New FlowLayoutPanel With {.Dock = DockStyle.Bottom, .Height = TabHeight, .BackColor = Color.WhiteSmoke}
 
         Public Sub New()
+            Controls.Add(sheetArea)
+            Controls.Add(tabStrip)
+            AddHandler sheetArea.Paint, AddressOf PaintSheet
             Document = New Workbook
-            SetStyle(ControlStyles.OptimizedDoubleBuffer Or ControlStyles.AllPaintingInWmPaint Or
-                     ControlStyles.UserPaint Or ControlStyles.ResizeRedraw, True)
-            BackColor = Color.White
-            AutoScroll = True
-            AutoScrollMinSize = New Size(2000, 2000)
         End Sub
 
         ''' <summary>Raised for an error the control meets; Handled stops it there.</summary>
         Public Event UnhandledException As EventHandler(Of SpreadsheetUnhandledExceptionEventArgs)
 
         Public Property Document As IWorkbook
+            Get
+                Return _document
+            End Get
+            Set(value As IWorkbook)
+                _document = value
+                ShowSheets()
+            End Set
+        End Property
+
         Public Property [ReadOnly] As Boolean
 
-        ''' <summary>Loads a .csv file into a new workbook; False when the file cannot be read.</summary>
+        ''' <summary>Loads a .xlsx, .xls or .csv file into a new workbook; False when the file cannot be read.</summary>
         Public Function LoadDocument(fileName As String) As Boolean
             Try
-                If Not Path.GetExtension(fileName).Equals(".csv", StringComparison.OrdinalIgnoreCase) Then Return False
                 Dim wb As New Workbook
-                Dim ws As Worksheet = wb.Worksheets(0)
-                ws.Name = Path.GetFileNameWithoutExtension(fileName)
-                Dim lines As String() = File.ReadAllLines(fileName)
-                For r As Integer = 0 To lines.Length - 1
-                    Dim fields = SplitCsvLine(lines(r))
-                    For c As Integer = 0 To fields.Count - 1
-                        If fields(c) <> "" Then ws.Cells(r, c).SetValue(TypedValue(fields(c)))
-                    Next
-                Next
+                Select Case Path.GetExtension(fileName).ToLowerInvariant()
+                    Case ".csv"
+                        Dim ws As Worksheet = wb.Worksheets(0)
+                        ws.Name = Path.GetFileNameWithoutExtension(fileName)
+                        Dim lines As String() = File.ReadAllLines(fileName)
+                        For r As Integer = 0 To lines.Length - 1
+                            Dim fields = SplitCsvLine(lines(r))
+                            For c As Integer = 0 To fields.Count - 1
+                                If fields(c) <> "" Then ws.Cells(r, c).SetValue(TypedValue(fields(c)))
+                            Next
+                        Next
+                    Case ".xlsx", ".xls"
+                        LoadExcel(fileName, wb)
+                    Case Else
+                        Return False
+                End Select
                 Document = wb
                 Invalidate()
                 Return True
@@ -62,6 +78,42 @@ Namespace DevExpress.XtraSpreadsheet
                 RaiseEvent UnhandledException(Me, e)
                 Return False
             End Try
+        End Function
+
+        ''' <summary>Each worksheet of the file, its cells as text, numbers, dates (numbers in a date format) or booleans.</summary>
+        Private Shared Sub LoadExcel(fileName As String, wb As Workbook)
+            Using stream As New FileStream(fileName, FileMode.Open, FileAccess.Read)
+                Dim book As NPOI.SS.UserModel.IWorkbook = NPOI.SS.UserModel.WorkbookFactory.Create(stream)
+                wb.Worksheets.Clear()
+                For i As Integer = 0 To book.NumberOfSheets - 1
+                    Dim sheet As NPOI.SS.UserModel.ISheet = book.GetSheetAt(i)
+                    Dim ws As Worksheet = wb.Worksheets.Add(sheet.SheetName)
+                    For r As Integer = sheet.FirstRowNum To sheet.LastRowNum
+                        Dim row As NPOI.SS.UserModel.IRow = sheet.GetRow(r)
+                        If row Is Nothing Then Continue For
+                        For Each cell As NPOI.SS.UserModel.ICell In row.Cells
+                            Dim value As Object = ExcelValue(cell)
+                            If value IsNot Nothing AndAlso Not "".Equals(value) Then ws.Cells(r, cell.ColumnIndex).SetValue(value)
+                        Next
+                    Next
+                Next
+            End Using
+        End Sub
+
+        Private Shared Function ExcelValue(cell As NPOI.SS.UserModel.ICell) As Object
+            Dim type As NPOI.SS.UserModel.CellType = cell.CellType
+            If type = NPOI.SS.UserModel.CellType.Formula Then type = cell.CachedFormulaResultType
+            Select Case type
+                Case NPOI.SS.UserModel.CellType.Numeric
+                    If NPOI.SS.UserModel.DateUtil.IsCellDateFormatted(cell) Then Return NPOI.SS.UserModel.DateUtil.GetJavaDate(cell.NumericCellValue)
+                    Return cell.NumericCellValue
+                Case NPOI.SS.UserModel.CellType.String
+                    Return cell.StringCellValue
+                Case NPOI.SS.UserModel.CellType.Boolean
+                    Return cell.BooleanCellValue
+                Case Else
+                    Return Nothing
+            End Select
         End Function
 
         Private Shared Function SplitCsvLine(line As String) As List(Of String)
@@ -100,42 +152,73 @@ Namespace DevExpress.XtraSpreadsheet
             Return field
         End Function
 
-        ' ---- Drawing the active worksheet ----
+        ' ---- Showing the active worksheet ----
 
-        Protected Overrides Sub OnPaint(e As PaintEventArgs)
-            MyBase.OnPaint(e)
-            Dim ws As Worksheet = Document?.Worksheets.ActiveWorksheet
+        ''' <summary>A tab for each worksheet; a click on one shows that sheet.</summary>
+        Private Sub ShowSheets()
+            tabStrip.Controls.Clear()
+            For Each ws As Worksheet In _document.Worksheets
+                Dim sheet As Worksheet = ws
+                Dim tab As New RadioButton With {.Appearance = Appearance.Button, .AutoSize = True, .Text = ws.Name,
+                                                 .Checked = ws Is _document.Worksheets.ActiveWorksheet, .Margin = New Padding(2, 0, 0, 0)}
+                AddHandler tab.Click, Sub()
+                                          _document.Worksheets.ActiveWorksheet = sheet
+                                          sheetArea.AutoScrollPosition = Point.Empty
+                                          sheetArea.Invalidate()
+                                      End Sub
+                tabStrip.Controls.Add(tab)
+            Next
+            sheetArea.Invalidate()
+        End Sub
+
+        ''' <summary>Keeps the tabs in step when the code changes the sheets or the active one.</summary>
+        Private Sub CheckTabs()
+            Dim names = _document.Worksheets.Select(Function(ws) ws.Name).ToList()
+            If Not names.SequenceEqual(tabStrip.Controls.Cast(Of Control)().Select(Function(t) t.Text)) Then
+                ShowSheets()
+                Return
+            End If
+            For i As Integer = 0 To names.Count - 1
+                CType(tabStrip.Controls(i), RadioButton).Checked = _document.Worksheets(i) Is _document.Worksheets.ActiveWorksheet
+            Next
+        End Sub
+
+        Private Sub PaintSheet(sender As Object, e As PaintEventArgs)
+            CheckTabs()
+            Dim ws As Worksheet = _document?.Worksheets.ActiveWorksheet
             If ws Is Nothing Then Return
             Dim g As Graphics = e.Graphics
-            Dim grid As New Rectangle(0, 0, ClientSize.Width, ClientSize.Height - TabHeight)
+            Dim grid As Rectangle = sheetArea.ClientRectangle
             Dim bold As New Font(Font, FontStyle.Bold)
-            Dim ox As Integer = -AutoScrollPosition.X, oy As Integer = -AutoScrollPosition.Y
+            Dim ox As Integer = -sheetArea.AutoScrollPosition.X, oy As Integer = -sheetArea.AutoScrollPosition.Y
             Dim firstRow As Integer = oy \ RowHeight
             Dim rowCount As Integer = grid.Height \ RowHeight + 1
+            Dim used As List(Of Cell) = ws.UsedCells().ToList()
 
-            g.SetClip(grid)
-            ' Column headers, row headers and grid lines.
+            ' Room to scroll to the last used row and column.
+            Dim lastColumn As Integer = used.Select(Function(c) c.LeftColumnIndex).DefaultIfEmpty(0).Max()
+            Dim width As Integer = HeaderWidth + Enumerable.Range(0, lastColumn + 2).Sum(Function(i) ws.Columns(i).Width)
+            Dim height As Integer = (used.Select(Function(c) c.TopRowIndex).DefaultIfEmpty(0).Max() + 3) * RowHeight
+            If sheetArea.AutoScrollMinSize <> New Size(width, height) Then
+                sheetArea.AutoScrollMinSize = New Size(width, height)
+                sheetArea.Invalidate()
+                Return
+            End If
+
+            ' Cells (after their grid lines), then the column and row headers over them.
             Dim x As Integer = HeaderWidth - ox, col As Integer = 0
             Dim colX As New List(Of Integer)
             While x < grid.Right AndAlso col < 200
                 colX.Add(x)
-                Dim w As Integer = ws.Columns(col).Width
-                g.FillRectangle(Brushes.Gainsboro, x, 0, w, RowHeight)
-                g.DrawString(Range.ColumnLetters(col), Font, Brushes.Black, x + w \ 2 - 5, 3)
                 g.DrawLine(Pens.LightGray, x, 0, x, grid.Bottom)
-                x += w
+                x += ws.Columns(col).Width
                 col += 1
             End While
             colX.Add(x)
             For r As Integer = 0 To rowCount
-                Dim y As Integer = (r + 1) * RowHeight
-                g.FillRectangle(Brushes.Gainsboro, 0, y, HeaderWidth, RowHeight)
-                g.DrawString((firstRow + r + 1).ToString(), Font, Brushes.Black, 4, y + 3)
-                g.DrawLine(Pens.LightGray, 0, y, grid.Right, y)
+                g.DrawLine(Pens.LightGray, 0, (r + 1) * RowHeight, grid.Right, (r + 1) * RowHeight)
             Next
-
-            ' Cells.
-            For Each c As Cell In ws.UsedCells().ToList()
+            For Each c As Cell In used
                 Dim r As Integer = c.TopRowIndex - firstRow
                 If r < 0 OrElse r > rowCount OrElse c.LeftColumnIndex >= colX.Count - 1 Then Continue For
                 Dim left As Integer = c.LeftColumnIndex, right As Integer = c.LeftColumnIndex
@@ -145,10 +228,21 @@ Namespace DevExpress.XtraSpreadsheet
                     right = Math.Min(merged.RightColumnIndex, colX.Count - 2)
                 End If
                 Dim cellRect As New Rectangle(colX(left), (r + 1) * RowHeight, colX(right + 1) - colX(left), RowHeight)
+                If merged IsNot Nothing Then g.FillRectangle(Brushes.White, cellRect)
                 DrawCell(g, ws, c, cellRect, bold)
             Next
-            g.ResetClip()
-            DrawTabs(g, ws)
+            For i As Integer = 0 To colX.Count - 2
+                g.FillRectangle(Brushes.Gainsboro, colX(i), 0, colX(i + 1) - colX(i), RowHeight)
+                g.DrawRectangle(Pens.Silver, colX(i), 0, colX(i + 1) - colX(i), RowHeight)
+                g.DrawString(Range.ColumnLetters(i), Font, Brushes.Black, New Rectangle(colX(i), 0, colX(i + 1) - colX(i), RowHeight),
+                             New StringFormat With {.Alignment = StringAlignment.Center, .LineAlignment = StringAlignment.Center})
+            Next
+            For r As Integer = 0 To rowCount
+                g.FillRectangle(Brushes.Gainsboro, 0, (r + 1) * RowHeight, HeaderWidth, RowHeight)
+                g.DrawRectangle(Pens.Silver, 0, (r + 1) * RowHeight, HeaderWidth, RowHeight)
+                g.DrawString((firstRow + r + 1).ToString(), Font, Brushes.Black, 4, (r + 1) * RowHeight + 3)
+            Next
+            g.FillRectangle(Brushes.Gainsboro, 0, 0, HeaderWidth, RowHeight)
         End Sub
 
         Private Sub DrawCell(g As Graphics, ws As Worksheet, c As Cell, r As Rectangle, bold As Font)
@@ -191,35 +285,26 @@ Namespace DevExpress.XtraSpreadsheet
                    c.LeftColumnIndex >= range.LeftColumnIndex AndAlso c.LeftColumnIndex <= range.RightColumnIndex
         End Function
 
-        Private Sub DrawTabs(g As Graphics, active As Worksheet)
-            tabAreas.Clear()
-            Dim y As Integer = ClientSize.Height - TabHeight
-            g.FillRectangle(Brushes.WhiteSmoke, 0, y, ClientSize.Width, TabHeight)
-            Dim x As Integer = 4
-            For Each ws As Worksheet In Document.Worksheets
-                Dim w As Integer = CInt(g.MeasureString(ws.Name, Font).Width) + 16
-                Dim r As New Rectangle(x, y, w, TabHeight - 2)
-                g.FillRectangle(If(ws Is active, Brushes.White, Brushes.Gainsboro), r)
-                g.DrawRectangle(Pens.Gray, r)
-                g.DrawString(ws.Name, Font, Brushes.Black, x + 8, y + 4)
-                tabAreas.Add(New KeyValuePair(Of Rectangle, Worksheet)(r, ws))
-                x += w + 2
-            Next
-        End Sub
+    End Class
 
-        ''' <summary>A click on a sheet's tab shows that sheet.</summary>
-        Protected Overrides Sub OnMouseClick(e As MouseEventArgs)
-            MyBase.OnMouseClick(e)
-            For Each t In tabAreas
-                If t.Key.Contains(e.Location) Then
-                    Document.Worksheets.ActiveWorksheet = t.Value
-                    Invalidate()
-                End If
-            Next
+    ''' <summary>The scrolled area the active worksheet is drawn in.</summary>
+    Friend Class SheetArea
+        Inherits ScrollableControl
+
+        Public Sub New()
+            SetStyle(ControlStyles.OptimizedDoubleBuffer Or ControlStyles.AllPaintingInWmPaint Or
+                     ControlStyles.UserPaint Or ControlStyles.ResizeRedraw, True)
+            BackColor = Color.White
+            AutoScroll = True
         End Sub
 
         Protected Overrides Sub OnScroll(se As ScrollEventArgs)
             MyBase.OnScroll(se)
+            Invalidate()
+        End Sub
+
+        Protected Overrides Sub OnMouseWheel(e As MouseEventArgs)
+            MyBase.OnMouseWheel(e)
             Invalidate()
         End Sub
     End Class

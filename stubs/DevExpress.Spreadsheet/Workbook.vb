@@ -431,13 +431,16 @@ Namespace DevExpress.Spreadsheet
             End Get
         End Property
 
-        ''' <summary>Widens each column to its longest value.</summary>
+        ''' <summary>Widens each column to its widest value, as drawn in bold.</summary>
         Public Sub AutoFit(firstColumnIndex As Integer, lastColumnIndex As Integer)
-            For i As Integer = firstColumnIndex To lastColumnIndex
-                Dim longest As Integer = sheet.UsedCells().Where(Function(c) c.LeftColumnIndex = i) _
-                    .Select(Function(c) c.DisplayText.Length).DefaultIfEmpty(0).Max()
-                Item(i).Width = Math.Max(40, longest * 7 + 10)
-            Next
+            Using bold As New Font(Control.DefaultFont, FontStyle.Bold)
+                For i As Integer = firstColumnIndex To lastColumnIndex
+                    Dim index As Integer = i
+                    Dim widest As Integer = sheet.UsedCells().Where(Function(c) c.LeftColumnIndex = index) _
+                        .Select(Function(c) TextRenderer.MeasureText(c.DisplayText, bold).Width).DefaultIfEmpty(0).Max()
+                    Item(i).Width = Math.Max(40, widest + 8)
+                Next
+            End Using
         End Sub
     End Class
 
