@@ -184,7 +184,16 @@ Namespace DevExpress.Xpo.DB
             Dim st = GetTable(ci.TableName)
             For Each m In ci.Members
                 If Not st.Table.Columns.Any(Function(c) c.Name = m.Name) Then
-                    st.Table.Columns.Add(New DBColumn(m.Name, m.ColumnType, m.Size))
+                    ' As an Access database reads them back: a Char is text of one character, a
+                    ' UInt16 a long integer.
+                    Select Case m.ColumnType
+                        Case DBColumnType.Char
+                            st.Table.Columns.Add(New DBColumn(m.Name, DBColumnType.String, If(m.Size = 0, 1, m.Size)))
+                        Case DBColumnType.UInt16
+                            st.Table.Columns.Add(New DBColumn(m.Name, DBColumnType.Int32, m.Size))
+                        Case Else
+                            st.Table.Columns.Add(New DBColumn(m.Name, m.ColumnType, m.Size))
+                    End Select
                 End If
             Next
         End Sub

@@ -205,7 +205,7 @@ Public Class SpreadsheetTests
             New Object() {"Dunn", "Di", "X1", New Date(2023, 12, 30)},
             New Object() {"Evans", Nothing, "X2"},
             New Object() {Nothing, Nothing, "X3", New Date(2023, 11, 1)}}))
-        Import(WriteCsv("patients.csv", "Surname,First name,Patient ID,Date of birth,History", "Fox,Fay,C1,2024-02-01,", "Gray,,C2,,""late, small""", "Hill,Hal,3003,2024-02-03,"))
+        Import(WriteCsv("patients.csv", "Surname,First name,Patient ID,Date of birth,History,Sex", "Fox,Fay,C1,2024-02-01,,F", "Gray,,C2,,""late, small"",", "Hill,Hal,3003,2024-02-03,,M"))
 
         Assert.Equal(before + 9, PatientCount())
         Assert.Contains(answered, Function(a) a.Contains("3 patients are ready to be imported from " & Path.Combine(home, "patients.csv")))
@@ -217,6 +217,7 @@ Public Class SpreadsheetTests
         Assert.Equal(New Date(2023, 12, 30), Find("PatientID = 'X1'").DateOfBirth)
         Assert.Equal("late, small", Find("PatientID = 'C2'").Notes)
         Assert.Equal("Fox", Find("PatientID = 'C1'").LastName)
+        Assert.Equal("F"c, Find("PatientID = 'C1'").Sex)
         Assert.Equal(New Date(2024, 2, 3), Find("PatientID = '3003'").DateOfBirth)
         Assert.Equal(before + 9, form.XpCollPatients.Count)
         form.Close()
