@@ -194,6 +194,7 @@ Partial Public Class MainForm : Inherits DevExpress.XtraBars.Ribbon.RibbonForm
 
         AddHandler ChartDPTE.CustomDrawSeries, AddressOf OnCustomDrawSeries
         AddHandler ChartDPTE.LegendItemChecked, AddressOf OnLegendItemChecked
+        AddHandler ChartSNR.CustomPaint, AddressOf OnCustomPaintIA
         ' The doubled braces survive String.Format as {A}, which the chart fills with the
         ' argument. An example result is "Frequency: 2 kHz".
         ChartSNR.CrosshairOptions.GroupHeaderPattern = String.Format("{0}: {{A}} kHz", ccr.Frequency)

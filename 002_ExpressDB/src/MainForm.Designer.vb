@@ -1687,6 +1687,7 @@ Partial Class MainForm
         Me.GridBand1.Columns.Add(Me.colTester)
         Me.GridBand1.Columns.Add(Me.colNotes)
         Me.GridBand1.Columns.Add(Me.colTestNumber)
+        Me.GridBand1.Columns.Add(Me.colStage2)
         Me.GridBand1.VisibleIndex = 0
         '
         'colEar

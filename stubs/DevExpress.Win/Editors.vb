@@ -506,6 +506,12 @@ Namespace DevExpress.XtraEditors
     ''' <summary>A form with the application's look.</summary>
     Public Class XtraForm
         Inherits Form
+
+        ''' <summary>A modal form disposed while shown ends its dialog, as on Windows (Mono would leave its owner disabled).</summary>
+        Protected Overrides Sub Dispose(disposing As Boolean)
+            If disposing AndAlso Modal Then DialogResult = DialogResult.Cancel
+            MyBase.Dispose(disposing)
+        End Sub
     End Class
 
     ''' <summary>Message boxes, shown by the Windows Forms MessageBox.</summary>

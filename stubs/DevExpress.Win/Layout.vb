@@ -417,7 +417,7 @@ Namespace DevExpress.XtraLayout
                     If c.Parent IsNot container Then container.Controls.Add(c)
                     c.Visible = True
                     Dim w As Integer = left + width - x
-                    If TypeOf c Is ButtonBase Then w = Math.Min(w, Math.Max(c.Width, c.GetPreferredSize(Size.Empty).Width))
+                    If TypeOf c Is ButtonBase Then w = Math.Min(w, Math.Max(c.Width, TextRenderer.MeasureText(c.Text, c.Font).Width + 16))
                     c.Bounds = New Rectangle(x, y, Math.Max(20, w), h)
                 End If
                 y += h + Gap

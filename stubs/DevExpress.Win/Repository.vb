@@ -50,6 +50,12 @@ Namespace DevExpress.XtraEditors.Repository
             Return New TextEdit(Me)
         End Function
 
+        ''' <summary>A copy for one in-place editor of a grid, whose events go to the same handlers: as in the real grid, changing
+        ''' the ActiveEditor's Properties leaves the column's item as it was.</summary>
+        Friend Overridable Function Copy() As RepositoryItem
+            Return CType(MemberwiseClone(), RepositoryItem)
+        End Function
+
         ''' <summary>The text an editor of this item shows for a value.</summary>
         Public Overridable Function GetDisplayText(editValue As Object) As String
             If editValue Is Nothing OrElse editValue Is DBNull.Value Then Return ""
@@ -221,6 +227,15 @@ Namespace DevExpress.XtraEditors.Repository
 
         Public Overrides Function CreateEditor() As BaseEdit
             Return New ComboBoxEdit(Me)
+        End Function
+
+        Friend Overrides Function Copy() As RepositoryItem
+            Dim c As RepositoryItemComboBox = CType(MyBase.Copy(), RepositoryItemComboBox)
+            c._Items = CreateItemCollection()
+            For Each o As Object In Items
+                c._Items.Add(o)
+            Next
+            Return c
         End Function
 
         Friend Sub RaiseSpin(editor As Object, e As SpinEventArgs)

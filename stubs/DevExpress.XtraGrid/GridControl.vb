@@ -57,6 +57,8 @@ Namespace DevExpress.XtraGrid
         Private _editColumn As GridColumn
         Private _inListChanged As Boolean
         Private _rowEdited As Boolean
+        Private _showingEditor As Boolean
+        Private _editStartValue As Object
         ' The list's own (ITypedList) descriptors of the fields asked for, Nothing where it has none.
         Private ReadOnly _typedFields As New Dictionary(Of String, PropertyDescriptor)
 
@@ -663,21 +665,33 @@ Namespace DevExpress.XtraGrid
             Dim c As GridColumn = ColumnOf(CurrentCellAddress.X)
             If v Is Nothing OrElse c Is Nothing OrElse row < 0 OrElse _editor IsNot Nothing OrElse Not v.CanEdit(c) Then Return
             If c.ColumnEdit Is Nothing Then
-                If BeginEdit(True) Then v.RaiseShownEditor(EventArgs.Empty)
+                _showingEditor = True
+                Try
+                    If BeginEdit(True) Then v.RaiseShownEditor(EventArgs.Empty)
+                Finally
+                    _showingEditor = False
+                End Try
                 Return
             End If
-            Dim ed As BaseEdit = c.ColumnEdit.CreateEditor()
+            Dim ed As BaseEdit = c.ColumnEdit.Copy().CreateEditor()
             ed.EditValue = GetFieldValue(GetRowObject(row), c.FieldName)
             ed.Bounds = GetCellDisplayRectangle(CurrentCellAddress.X, row, False)
             Controls.Add(ed)
             _editor = ed
             _editRow = row
             _editColumn = c
+            _editStartValue = ed.EditValue
             _rowEdited = False
             AddHandler ed.Leave, AddressOf EditorLeave
             ed.Focus()
             v.RaiseShownEditor(EventArgs.Empty)
         End Sub
+
+        ''' <summary>Mono's DataGridView starts editing a clicked current cell whatever its EditMode: only ShowEditor does here.</summary>
+        Public Overrides Function BeginEdit(selectAll As Boolean) As Boolean
+            If Not _showingEditor Then Return False
+            Return MyBase.BeginEdit(selectAll)
+        End Function
 
         ''' <summary>Writes the active editor's value to its cell.</summary>
         Friend Sub PostEditor()
@@ -686,10 +700,9 @@ Namespace DevExpress.XtraGrid
                 Return
             End If
             Dim row As Object = GetRowObject(_editRow)
-            If Not Object.Equals(GetFieldValue(row, _editColumn.FieldName), _editor.EditValue) Then
-                SetFieldValue(row, _editColumn.FieldName, _editor.EditValue, False)
-                _rowEdited = True
-            End If
+            If Not Object.Equals(GetFieldValue(row, _editColumn.FieldName), _editor.EditValue) Then SetFieldValue(row, _editColumn.FieldName, _editor.EditValue, False)
+            ' A value the editor's own handlers already wrote to the row still ends the row's edit (and so saves it).
+            If Not Object.Equals(_editStartValue, _editor.EditValue) Then _rowEdited = True
             If _editRow < RowCount Then InvalidateRow(_editRow)
         End Sub
 

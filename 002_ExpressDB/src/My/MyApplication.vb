@@ -35,6 +35,7 @@ Namespace My
                         CurrentUICulturePrefixDirectory = CultureInfo.CurrentUICulture.TwoLetterISOLanguageName
             ' The trailing backslash lets the prefix be joined straight to a file name.
             CurrentUICulturePrefixDirectory &= "\"
+            CurrentUICulturePrefixDirectory = IO.Path.GetFullPath(CurrentUICulturePrefixDirectory)
             Debug.WriteLine(String.Format("CurrentCulturePrefix is {0} in thread {1}", CurrentUICulturePrefixDirectory, Thread.CurrentThread.ToString))
 
         End Sub
