@@ -313,6 +313,7 @@ Partial Public Class MainForm
                 Next
                 uow.Delete(recentTestsToDelete)
                 uow.CommitChanges()
+                RefreshViews()
             Else
                 XtraMessageBox.Show(My.Resources.Resources.PleaseSelectPatientsOrTestsToDelete, BrandedProductName)
             End If
