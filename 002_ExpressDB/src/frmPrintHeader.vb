@@ -29,7 +29,8 @@ Public Class frmPrintHeader
         My.Settings.HeaderLogoFile = HeaderLogoFile
         My.Settings.Save()
 
-        Me.Hide()
+        ' Ends the dialog; hiding it, under Mono, leaves the main window disabled.
+        Me.DialogResult = DialogResult.OK
 
     End Sub
 
@@ -46,7 +47,7 @@ Public Class frmPrintHeader
                 ' The chosen image is always copied to one fixed name with no extension,
                 ' overwriting any earlier copy. Settings store the path of this copy, not of the
                 ' original file.
-                HeaderLogoFile = GetUserDataPath() & "\HeaderLogo"
+                HeaderLogoFile = IO.Path.Combine(GetUserDataPath(), "HeaderLogo")
                 IO.File.Copy(ofd.FileName, HeaderLogoFile, True)
                 PBUserLogo.ImageLocation = HeaderLogoFile
             End If
@@ -79,7 +80,7 @@ Public Class frmPrintHeader
         My.Settings.HeaderLogoFile = HeaderLogoFile
         My.Settings.Save()
 
-        Me.Hide()
+        Me.DialogResult = DialogResult.OK
     End Sub
 
 End Class

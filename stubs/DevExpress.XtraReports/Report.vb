@@ -1,7 +1,8 @@
 ' Stand-in for the report and its bands in DevExpress XtraReports (DevExpress.XtraReports.UI):
 ' XtraReport, the bands (detail, group header with group fields, detail report, page header and
-' footer, margins), ReportPrintTool. The report engine is a renderer and a printer is a device:
-' CreateDocument does not lay out pages yet and printing sends nothing.
+' footer, margins), ReportPrintTool. CreateDocument walks the bands over the data source as the
+' report sets them up (group fields, sort fields, detail reports), raising BeforePrint and taking
+' the bindings, into the printing system's document, which lays them out on pages (Printing.vb).
 Imports System.ComponentModel
 Imports System.Drawing.Printing
 Imports DevExpress.XtraPrinting
@@ -70,6 +71,21 @@ Namespace DevExpress.XtraReports.UI
 
         Public Property KeepTogether As Boolean
         Public Property PageBreak As PageBreak = PageBreak.None
+        ''' <summary>In report units.</summary>
+        Public Property Height As Integer
+
+        ''' <summary>Raises BeforePrint and prints the controls for the row; Nothing when the band is hidden or cancelled.</summary>
+        Friend Function PrintFor(row As Object) As PrintedBand
+            If Not Visible Then Return Nothing
+            Dim e As New PrintEventArgs()
+            OnBeforePrint(e)
+            If e.Cancel Then Return Nothing
+            Dim printed As New PrintedBand(Report.Dpi, Height)
+            For Each c As XRControl In Controls
+                c.Print(row, PointF.Empty, printed)
+            Next
+            Return printed
+        End Function
     End Class
 
     Public Class DetailBand
@@ -143,12 +159,89 @@ Namespace DevExpress.XtraReports.UI
         Public Function GetCurrentRow() As Object
             Return CurrentRow
         End Function
+
+        ''' <summary>
+        ''' Prints the rows sorted by the group fields and the detail band's sort fields: the group
+        ''' headers where the group's values change, the detail band for each row and then the detail
+        ''' reports, kept with it when the detail band says so.
+        ''' </summary>
+        Friend Sub WriteRows(rows As IEnumerable(Of Object), doc As Document, contentWidth As Single)
+            Dim headers = Bands.OfType(Of GroupHeaderBand)().ToList()
+            Dim detail = Bands.OfType(Of DetailBand)().FirstOrDefault()
+            Dim groupFields = headers.SelectMany(Function(h) h.GroupFields).ToList()
+            Dim ordered = rows.OrderBy(Function(r) 0)
+            For Each f In groupFields.Concat(If(detail Is Nothing, New GroupFieldCollection, detail.SortFields))
+                Dim name As String = f.FieldName
+                If f.SortOrder = XRColumnSortOrder.Ascending Then ordered = ordered.ThenBy(Function(r) Global.DevExpress.XtraCharts.Series.GetMemberValue(r, name), Comparer(Of Object).Default)
+                If f.SortOrder = XRColumnSortOrder.Descending Then ordered = ordered.ThenByDescending(Function(r) Global.DevExpress.XtraCharts.Series.GetMemberValue(r, name), Comparer(Of Object).Default)
+            Next
+            Dim lastKey As Object() = Nothing
+            Dim repeated As PrintedBand = Nothing
+            For Each row In ordered
+                CurrentRow = row
+                Dim key = groupFields.Select(Function(f) Global.DevExpress.XtraCharts.Series.GetMemberValue(row, f.FieldName)).ToArray()
+                If lastKey Is Nothing OrElse Not key.SequenceEqual(lastKey) Then
+                    lastKey = key
+                    repeated = Nothing
+                    For Each h In headers
+                        Dim printed = h.PrintFor(row)
+                        If printed Is Nothing Then Continue For
+                        printed.PageBreakBefore = h.PageBreak = PageBreak.BeforeBand
+                        doc.Blocks.Add(printed)
+                        If h.RepeatEveryPage Then repeated = printed
+                    Next
+                End If
+                Dim block = If(detail?.PrintFor(row), New PrintedBand(Report.Dpi, 0))
+                block.RepeatedHeader = repeated
+                doc.Blocks.Add(block)
+                For Each dr In Bands.OfType(Of DetailReportBand)().OrderBy(Function(d) d.Level)
+                    Dim passes = dr.PrintPasses(row, contentWidth)
+                    If passes Is Nothing Then Continue For
+                    If detail IsNot Nothing AndAlso detail.KeepTogetherWithDetailReports Then
+                        block.Append(passes, 0, block.Height)
+                    Else
+                        passes.RepeatedHeader = repeated
+                        doc.Blocks.Add(passes)
+                    End If
+                Next
+            Next
+            CurrentRow = Nothing
+        End Sub
     End Class
 
     Public Class DetailReportBand
         Inherits XtraReportBase
 
         Public Property Level As Integer
+
+        ''' <summary>
+        ''' Prints the detail band ReportPrintOptions.DetailCount times for the report's row (the stand-in
+        ''' reads no data source of the detail report's own); a multi-column band puts the passes across
+        ''' its columns, which share the content width.
+        ''' </summary>
+        Friend Function PrintPasses(row As Object, contentWidth As Single) As PrintedBand
+            Dim detail = Bands.OfType(Of DetailBand)().FirstOrDefault()
+            If Not Visible OrElse detail Is Nothing Then Return Nothing
+            Dim columns As Integer = If(detail.MultiColumn.Mode = MultiColumnMode.None, 1, Math.Max(1, detail.MultiColumn.ColumnCount))
+            Dim spacing As Single = detail.MultiColumn.ColumnSpacing
+            Dim columnWidth As Single = (contentWidth - spacing * (columns - 1)) / columns
+            Dim result As New PrintedBand(Report.Dpi, 0)
+            Dim column As Integer
+            Dim top, rowHeight As Single
+            For pass As Integer = 1 To Math.Max(1, ReportPrintOptions.DetailCount)
+                Dim printed = detail.PrintFor(row)
+                If printed Is Nothing Then Continue For
+                result.Append(printed, column * (columnWidth + spacing), top)
+                rowHeight = Math.Max(rowHeight, printed.Height)
+                column += 1
+                If column = columns Then
+                    column = 0
+                    top += rowHeight
+                    rowHeight = 0
+                End If
+            Next
+            Return result
+        End Function
     End Class
 
     Public Class DefaultPrinterSettingsUsing
@@ -169,6 +262,8 @@ Namespace DevExpress.XtraReports.UI
         Public Property SnappingMode As SnappingMode = SnappingMode.SnapLines
         Public Property Version As String = ""
         Public Property PaperKind As PaperKind = PaperKind.Letter
+        ''' <summary>Report units an inch: 100 (hundredths of an inch) or 254 (tenths of a millimetre).</summary>
+        Public Property Dpi As Single = 100
         ''' <summary>In hundredths of an inch.</summary>
         Public Property PageSize As New Size(850, 1100)
         Public Property Margins As New Margins(100, 100, 100, 100)
@@ -176,12 +271,23 @@ Namespace DevExpress.XtraReports.UI
         Public ReadOnly Property ExportOptions As New ExportOptions
         Public ReadOnly Property DefaultPrinterSettingsUsing As New DefaultPrinterSettingsUsing
 
-        ''' <summary>Lays the report out into the printing system's document (not done by this stand-in yet).</summary>
+        ''' <summary>Prints the page header and footer once and the bands over the data source into the printing system's document.</summary>
         Public Sub CreateDocument()
             CreateDocument(False)
         End Sub
 
         Public Sub CreateDocument(buildPagesInBackground As Boolean)
+            Dim doc As Document = PrintingSystem.Document
+            doc.Dpi = Dpi
+            doc.Blocks.Clear()
+            doc.Header = Bands.OfType(Of PageHeaderBand)().FirstOrDefault()?.PrintFor(Nothing)
+            doc.Footer = Bands.OfType(Of PageFooterBand)().FirstOrDefault()?.PrintFor(Nothing)
+            Dim source As Object = DataSource
+            If TypeOf source Is IListSource Then source = CType(source, IListSource).GetList()
+            Dim rows As IEnumerable(Of Object) = If(TypeOf source Is IEnumerable, CType(source, IEnumerable).Cast(Of Object)().ToList(), New List(Of Object))
+            ' A multi-column band shares out the report's width: that of its widest band.
+            Dim width As Integer = Bands.SelectMany(Function(b) b.Controls).Select(Function(c) c.Location.X + c.Size.Width).DefaultIfEmpty(0).Max()
+            WriteRows(rows, doc, width)
         End Sub
 
         Public Sub ExportToPdf(path As String)
@@ -212,16 +318,18 @@ Namespace DevExpress.XtraReports.UI
 
         Public ReadOnly Property PreviewRibbonForm As PrintPreviewRibbonFormEx
             Get
-                If previewForm Is Nothing Then previewForm = New PrintPreviewRibbonFormEx
+                If previewForm Is Nothing Then previewForm = New PrintPreviewRibbonFormEx With {.PrintingSystem = report.PrintingSystem}
                 Return previewForm
             End Get
         End Property
 
-        ''' <summary>Sends the document's pages to the default printer (none are laid out yet).</summary>
+        ''' <summary>Sends the document's pages to the default printer.</summary>
         Public Sub Print()
+            report.PrintingSystem.Print(Nothing)
         End Sub
 
         Public Sub Print(printerName As String)
+            report.PrintingSystem.Print(printerName)
         End Sub
     End Class
 

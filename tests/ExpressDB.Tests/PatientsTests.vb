@@ -16,10 +16,7 @@ Imports Res = ExpressDB.My.Resources.Resources
 ' modal dialogs: it answers the message boxes (Mono's MessageBoxForm) with the reply and runs the
 ' action given for a form once that form is open.
 Public Class PatientsTests
-    Implements IDisposable
-
-    Private ReadOnly home As String = Path.Combine(Path.GetTempPath(), "PatientsTests_" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly startFolder As String = Environment.CurrentDirectory
+    Inherits ProgramHome
     Private ReadOnly user As New System.Windows.Forms.Timer With {.Interval = 100}
     ''' <summary>The texts of the message boxes answered, in order.</summary>
     Private ReadOnly answered As New List(Of String)
@@ -28,18 +25,12 @@ Public Class PatientsTests
     Private ReadOnly actions As New List(Of KeyValuePair(Of Func(Of Form, Boolean), Action(Of Form)))
 
     Public Sub New()
-        Directory.CreateDirectory(home)
-        Environment.SetEnvironmentVariable("HOMEDRIVE", Path.GetPathRoot(home))
-        Environment.SetEnvironmentVariable("HOMEPATH", home.Substring(Path.GetPathRoot(home).Length))
-        BrandedProductName = "ExpressDB Tests"
-        ProductRegistryKey = "HKEY_CURRENT_USER\Software\ExpressDB Tests\" & Path.GetFileName(home)
-        CurrentUICulturePrefixDirectory = Path.Combine(home, "en") & "\"
         ' The grid layouts and the skin are kept in the folder the program starts from.
         Environment.CurrentDirectory = home
         AddHandler user.Tick, Sub()
                                   For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
                                       If f.GetType().Name = "MessageBoxForm" Then
-                                          answered.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
+                                          answered.Add(MessageBoxText(f))
                                           f.DialogResult = reply
                                           Continue For
                                       End If
@@ -55,27 +46,10 @@ Public Class PatientsTests
         user.Start()
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overrides Sub Dispose()
         user.Dispose()
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            f.Close()
-        Next
-        DBLockFileStream.Close()
-        XpoDefault.DataLayer = Nothing
-        XpoDefault.Session = Nothing
-        Environment.CurrentDirectory = startFolder
-        Registry.CurrentUser.DeleteSubKeyTree("Software\ExpressDB Tests\" & Path.GetFileName(home), False)
-        Directory.Delete(home, True)
+        MyBase.Dispose()
     End Sub
-
-    ''' <summary>The main window, as the program's start makes and shows it (its default instance).</summary>
-    Private Shared Function StartMainForm() As MainForm
-        Global.ExpressDB.My.MyProject.Forms.MainForm = Nothing
-        Dim form As MainForm = Global.ExpressDB.My.MyProject.Forms.MainForm
-        form.Show()
-        Application.DoEvents()
-        Return form
-    End Function
 
     ''' <summary>Closes the main window and starts the program again.</summary>
     Private Shared Function Restart(form As MainForm) As MainForm

@@ -8,20 +8,12 @@ Imports ExpressDB
 ' Issue 8: jobs 19 and 20, the tests as a spreadsheet and the import of patients, from the main
 ' window the program starts.
 Public Class SpreadsheetTests
-    Implements IDisposable
-
-    Private ReadOnly home As String = Path.Combine(Path.GetTempPath(), "SpreadsheetTests_" & Guid.NewGuid().ToString("N"))
+    Inherits ProgramHome
     Private ReadOnly answerer As New Timer With {.Interval = 100}
     ''' <summary>The texts of the message boxes answered, and the mappings the column selector showed.</summary>
     Private ReadOnly answered As New List(Of String)
 
     Public Sub New()
-        Directory.CreateDirectory(home)
-        Environment.SetEnvironmentVariable("HOMEDRIVE", Path.GetPathRoot(home))
-        Environment.SetEnvironmentVariable("HOMEPATH", home.Substring(Path.GetPathRoot(home).Length))
-        BrandedProductName = "ExpressDB Tests"
-        ProductRegistryKey = "HKEY_CURRENT_USER\Software\ExpressDB Tests\" & Path.GetFileName(home)
-        CurrentUICulturePrefixDirectory = Path.Combine(home, "en") & "\"
         ' Answers the program's dialogs as a user would: OK in the column selector, Yes to a
         ' message box.
         AddHandler answerer.Tick, Sub()
@@ -38,7 +30,7 @@ Public Class SpreadsheetTests
                                               answered.AddRange(selector.ColumnMappingsList.Select(Function(c) c.UserSuppliedColumnName & "=" & c.ColumnName))
                                               selector.OKButton.PerformClick()
                                           ElseIf f.GetType().Name = "MessageBoxForm" Then
-                                              answered.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f)))
+                                              answered.Add(MessageBoxText(f))
                                               f.DialogResult = DialogResult.Yes
                                           End If
                                       Next
@@ -46,26 +38,10 @@ Public Class SpreadsheetTests
         answerer.Start()
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overrides Sub Dispose()
         answerer.Dispose()
-        For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()
-            f.Close()
-        Next
-        DBLockFileStream.Close()
-        XpoDefault.DataLayer = Nothing
-        XpoDefault.Session = Nothing
-        Registry.CurrentUser.DeleteSubKeyTree("Software\ExpressDB Tests\" & Path.GetFileName(home), False)
-        Directory.Delete(home, True)
+        MyBase.Dispose()
     End Sub
-
-    ''' <summary>The main window, as the program's start makes and shows it (its default instance).</summary>
-    Private Shared Function StartMainForm() As MainForm
-        Global.ExpressDB.My.MyProject.Forms.MainForm = Nothing
-        Dim form As MainForm = Global.ExpressDB.My.MyProject.Forms.MainForm
-        form.Show()
-        Application.DoEvents()
-        Return form
-    End Function
 
     Private Shared Function AddTest(uow As UnitOfWork, p As Patient, tester As String, outcome As Short, hour As Integer) As Test
         Dim t As New DPTest(uow)

@@ -11,31 +11,7 @@ Imports ExpressDB
 ' Jobs 1 and 2: the start opens the database in the user's home, creating it when missing, and
 ' closing keeps the preferences for the next start.
 Public Class StartTests
-    Implements IDisposable
-
-    Private ReadOnly home As String = Path.Combine(Path.GetTempPath(), "StartTests_" & Guid.NewGuid().ToString("N"))
-
-    Public Sub New()
-        Directory.CreateDirectory(home)
-        Environment.SetEnvironmentVariable("HOMEDRIVE", Path.GetPathRoot(home))
-        Environment.SetEnvironmentVariable("HOMEPATH", home.Substring(Path.GetPathRoot(home).Length))
-        ' What MyApplication_Startup sets, under a registry key of the test's own.
-        BrandedProductName = "ExpressDB Tests"
-        ProductRegistryKey = "HKEY_CURRENT_USER\Software\ExpressDB Tests\" & Path.GetFileName(home)
-        CurrentUICulturePrefixDirectory = Path.Combine(home, "en") & "\"
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        Registry.CurrentUser.DeleteSubKeyTree("Software\ExpressDB Tests\" & Path.GetFileName(home), False)
-        Directory.Delete(home, True)
-    End Sub
-
-    Private Shared Function StartMainForm() As MainForm
-        Dim form As New MainForm()
-        form.Show()
-        Application.DoEvents()
-        Return form
-    End Function
+    Inherits ProgramHome
 
     <Fact>
     Public Sub Start_CreatesDatabase_AndClose_KeepsPreferencesForTheNextStart()
