@@ -8,7 +8,9 @@ export LD_PRELOAD="$(stubs/ptyserial/build.sh)"
 dotnet build 002_ExpressDB/src/ExpressDB.vbproj -nologo -v q
 export MONO_IOMAP=all HOMEDRIVE= HOMEPATH="$HOME"
 export TEMP="${TEMP:-/tmp}" APPDATA="${APPDATA:-$HOME/.config}"
-run=(mono 002_ExpressDB/src/bin/Debug/net48/ExpressDB.exe "$@")
+# Started from its own folder, as Windows starts it: the program keeps its layouts there.
+cd 002_ExpressDB/src/bin/Debug/net48
+run=(mono ExpressDB.exe "$@")
 if [ -z "${DISPLAY:-}" ]; then
   exec xvfb-run -a "${run[@]}"
 fi

@@ -444,7 +444,7 @@ Namespace DevExpress.XtraGrid
             KeepFocus(Sub() MyBase.OnBindingContextChanged(e))
         End Sub
 
-        Private Sub KeepFocus(action As Action)
+        Friend Sub KeepFocus(action As Action)
             Dim row As Integer = CurrentCellAddress.Y
             Dim selection As Integer() = SelectedRowHandles()
             _inInput += 1

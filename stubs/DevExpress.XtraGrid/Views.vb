@@ -293,7 +293,8 @@ Namespace DevExpress.XtraGrid.Views.Grid
                 Dim g As GridControl = GridControl
                 If g Is Nothing OrElse value Is Nothing OrElse value.GridColumnControl Is Nothing OrElse Not value.GridColumnControl.Visible Then Return
                 If g.CurrentCellAddress.Y >= 0 AndAlso g.CurrentCellAddress.X <> value.GridColumnControl.Index Then
-                    g.CurrentCell = g.Rows(g.CurrentCellAddress.Y).Cells(value.GridColumnControl.Index)
+                    ' Moving the current cell selects its row alone: the selection is kept.
+                    g.KeepFocus(Sub() g.CurrentCell = g.Rows(g.CurrentCellAddress.Y).Cells(value.GridColumnControl.Index))
                 End If
             End Set
         End Property

@@ -99,6 +99,8 @@ Public Class ReportTests
         uow.CommitChanges()
         form.XpCollPatients.Reload()
         form.GridViewPatients.Focus()
+        ' As the user clicks them, in the ID column.
+        form.GridViewPatients.FocusedColumn = form.GridViewPatients.Columns.ColumnByFieldName("PatientID")
         For h As Integer = 0 To form.GridViewPatients.RowCount - 1
             If Not CType(form.GridViewPatients.GetRow(h), Patient).UnNamed Then form.GridViewPatients.SelectRow(h)
         Next
@@ -144,7 +146,10 @@ Public Class ReportTests
                         Dim smaller = preview.Ribbon.Items.Cast(Of DevExpress.XtraBars.BarItem)().First(Function(i) i.Caption = "Scale -10%")
                         smaller.PerformClick()
                     End Sub
-        form.iPrint.PerformClick()
+        ' Clicked in the ribbon, which takes the focus from the patients grid.
+        Dim printButton = Descendants(form).OfType(Of Button)().First(Function(b) b.Text = form.iPrint.Caption)
+        Assert.True(printButton.Focus())
+        printButton.PerformClick()
 
         Dim first = Assert.Single(previews)
         AssertPatientPages(first.Key, "Jones", "Bob", "J-200", 6)
