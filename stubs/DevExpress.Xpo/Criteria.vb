@@ -9,8 +9,6 @@ Namespace DevExpress.Data.Filtering
     Public Enum BinaryOperatorType
         Equal
         NotEqual
-        Greater
-        Less
         LessOrEqual
         GreaterOrEqual
     End Enum
@@ -91,15 +89,13 @@ Namespace DevExpress.Data.Filtering
             Select Case _type
                 Case BinaryOperatorType.Equal : Return comparable AndAlso order = 0
                 Case BinaryOperatorType.NotEqual : Return Not (comparable AndAlso order = 0)
-                Case BinaryOperatorType.Greater : Return comparable AndAlso a IsNot Nothing AndAlso b IsNot Nothing AndAlso order > 0
-                Case BinaryOperatorType.Less : Return comparable AndAlso a IsNot Nothing AndAlso b IsNot Nothing AndAlso order < 0
                 Case BinaryOperatorType.GreaterOrEqual : Return comparable AndAlso a IsNot Nothing AndAlso b IsNot Nothing AndAlso order >= 0
                 Case Else : Return comparable AndAlso a IsNot Nothing AndAlso b IsNot Nothing AndAlso order <= 0
             End Select
         End Function
 
         Public Overrides Function ToString() As String
-            Dim symbols = {"=", "<>", ">", "<", "<=", ">="}
+            Dim symbols = {"=", "<>", "<=", ">="}
             Return _left.ToString() & " " & symbols(_type) & " " & _right.ToString()
         End Function
     End Class
@@ -167,30 +163,25 @@ Namespace DevExpress.Data.Filtering
         End Function
     End Class
 
-    ''' <summary>[Collection][condition] (some element fits), or Count() over a collection or over the queried objects.</summary>
+    ''' <summary>[Collection][condition] (some element fits); with no collection, Count() of the queried objects (see Session.Evaluate).</summary>
     Friend Class AggregateOperand
         Inherits CriteriaOperator
         Public ReadOnly CollectionProperty As String
         Public ReadOnly Condition As CriteriaOperator
-        Public ReadOnly IsCount As Boolean
 
-        Public Sub New(collectionProperty As String, condition As CriteriaOperator, isCount As Boolean)
+        Public Sub New(collectionProperty As String, condition As CriteriaOperator)
             Me.CollectionProperty = collectionProperty
             Me.Condition = condition
-            Me.IsCount = isCount
         End Sub
 
         Friend Overrides Function Evaluate(obj As Object) As Object
             Dim items = TryCast(ObjectPath.GetValue(obj, CollectionProperty), IEnumerable)
-            Dim count = If(items Is Nothing, 0, items.Cast(Of Object)().Count(Function(o) Condition Is Nothing OrElse Condition.Fit(o)))
-            If IsCount Then Return count
-            Return count > 0
+            Return items IsNot Nothing AndAlso items.Cast(Of Object)().Any(Function(o) Condition.Fit(o))
         End Function
 
         Public Overrides Function ToString() As String
-            Dim text = If(CollectionProperty Is Nothing, "", "[" & CollectionProperty & "][" & If(Condition Is Nothing, "", Condition.ToString()) & "]")
-            If IsCount Then Return If(text = "", "Count()", text & ".Count()")
-            Return text
+            If CollectionProperty Is Nothing Then Return "Count()"
+            Return "[" & CollectionProperty & "][" & Condition.ToString() & "]"
         End Function
     End Class
 
@@ -200,7 +191,6 @@ Namespace DevExpress.Data.Filtering
         Public Shared Function Normalize(value As Object) As Object
             If TypeOf value Is XPBaseObject Then Return CType(value, XPBaseObject).Key
             If TypeOf value Is Char Then Return CStr(value)
-            If TypeOf value Is [Enum] Then Return Convert.ToInt64(value)
             Return value
         End Function
 
@@ -276,6 +266,16 @@ Namespace DevExpress.Data.Filtering
             Return current
         End Function
 
+        ''' <summary>Sets a property by name, converting the value to its type; Nothing or DBNull clears it.</summary>
+        Public Shared Sub SetValue(obj As Object, name As String, value As Object)
+            Dim p = FindProperty(obj.GetType(), name)
+            If value Is Nothing OrElse TypeOf value Is DBNull Then
+                p.SetValue(obj, Nothing, Nothing)
+            Else
+                p.SetValue(obj, CTypeDynamic(value, p.PropertyType), Nothing)
+            End If
+        End Sub
+
         ''' <summary>The type a path reads, or Object where it cannot be told.</summary>
         Public Shared Function GetPathType(type As Type, path As String) As Type
             For Each part In Clean(path).Split("."c)
@@ -304,7 +304,7 @@ Namespace DevExpress.Data.Filtering
         End Function
     End Class
 
-    ''' <summary>Recursive descent over the criteria language: Or, And, Not, comparisons, Is Null, In, operands.</summary>
+    ''' <summary>Recursive descent over the criteria the program uses: Or, And, Not, comparisons, Is Null, In, operands.</summary>
     Friend Class CriteriaParser
         Private ReadOnly _text As String
         Private ReadOnly _parameters As Object()
@@ -365,7 +365,7 @@ Namespace DevExpress.Data.Filtering
         Private Function ParseOr() As CriteriaOperator
             Dim left = ParseAnd()
             Dim group As GroupOperator = Nothing
-            While Keyword("OR") OrElse Symbol("||")
+            While Keyword("OR")
                 If group Is Nothing Then group = New GroupOperator(False, left)
                 group.Operands.Add(ParseAnd())
             End While
@@ -375,7 +375,7 @@ Namespace DevExpress.Data.Filtering
         Private Function ParseAnd() As CriteriaOperator
             Dim left = ParseNot()
             Dim group As GroupOperator = Nothing
-            While Keyword("AND") OrElse Symbol("&&")
+            While Keyword("AND")
                 If group Is Nothing Then group = New GroupOperator(True, left)
                 group.Operands.Add(ParseNot())
             End While
@@ -384,23 +384,15 @@ Namespace DevExpress.Data.Filtering
 
         Private Function ParseNot() As CriteriaOperator
             If Keyword("NOT") Then Return New UnaryOperator(False, ParseNot())
-            If Current() = "!"c AndAlso (_pos + 1 >= _text.Length OrElse _text(_pos + 1) <> "="c) Then
-                _pos += 1
-                Return New UnaryOperator(False, ParseNot())
-            End If
             Return ParseComparison()
         End Function
 
         Private Function ParseComparison() As CriteriaOperator
             Dim left = ParsePrimary()
             If Keyword("IS") Then
-                Dim negate = Keyword("NOT")
                 If Not Keyword("NULL") Then Throw Failure("Null expected")
-                Dim isNull As CriteriaOperator = New UnaryOperator(True, left)
-                Return If(negate, New UnaryOperator(False, isNull), isNull)
+                Return New UnaryOperator(True, left)
             End If
-            Dim start = _pos
-            Dim negateIn = Keyword("NOT")
             If Keyword("IN") Then
                 Dim result As New InOperator(left)
                 Expect("(")
@@ -408,12 +400,10 @@ Namespace DevExpress.Data.Filtering
                     result.Values.Add(ParsePrimary())
                 Loop While Symbol(",")
                 Expect(")")
-                Return If(negateIn, CType(New UnaryOperator(False, result), CriteriaOperator), result)
+                Return result
             End If
-            _pos = start
-            Dim symbols = {"==", "<>", "!=", "<=", ">=", "=", "<", ">"}
-            Dim types = {BinaryOperatorType.Equal, BinaryOperatorType.NotEqual, BinaryOperatorType.NotEqual, BinaryOperatorType.LessOrEqual,
-                         BinaryOperatorType.GreaterOrEqual, BinaryOperatorType.Equal, BinaryOperatorType.Less, BinaryOperatorType.Greater}
+            Dim symbols = {"<>", "<=", ">=", "="}
+            Dim types = {BinaryOperatorType.NotEqual, BinaryOperatorType.LessOrEqual, BinaryOperatorType.GreaterOrEqual, BinaryOperatorType.Equal}
             For i = 0 To symbols.Length - 1
                 If Symbol(symbols(i)) Then Return New BinaryOperator(left, ParsePrimary(), types(i))
             Next
@@ -434,13 +424,7 @@ Namespace DevExpress.Data.Filtering
                 Return New OperandValue(_parameters(_nextParameter - 1))
             ElseIf c = "'"c Then
                 Return New OperandValue(ReadString())
-            ElseIf c = "#"c Then
-                Dim close = _text.IndexOf("#"c, _pos + 1)
-                If close < 0 Then Throw Failure("'#' expected")
-                Dim value = DateTime.Parse(_text.Substring(_pos + 1, close - _pos - 1), CultureInfo.InvariantCulture)
-                _pos = close + 1
-                Return New OperandValue(value)
-            ElseIf Char.IsDigit(c) OrElse (c = "-"c AndAlso _pos + 1 < _text.Length AndAlso Char.IsDigit(_text(_pos + 1))) Then
+            ElseIf Char.IsDigit(c) Then
                 Return New OperandValue(ReadNumber())
             ElseIf c = "["c Then
                 Dim close = _text.IndexOf("]"c, _pos + 1)
@@ -450,34 +434,29 @@ Namespace DevExpress.Data.Filtering
                 Return ParseCollectionCondition(name)
             ElseIf IsNameChar(c) Then
                 Dim start = _pos
-                While _pos < _text.Length AndAlso (IsNameChar(_text(_pos)) OrElse _text(_pos) = "."c OrElse _text(_pos) = "!"c AndAlso (_pos + 1 >= _text.Length OrElse _text(_pos + 1) <> "="c))
+                While _pos < _text.Length AndAlso (IsNameChar(_text(_pos)) OrElse _text(_pos) = "."c)
                     _pos += 1
                 End While
                 Dim name = _text.Substring(start, _pos - start)
                 If name.Equals("True", StringComparison.OrdinalIgnoreCase) Then Return New OperandValue(True)
                 If name.Equals("False", StringComparison.OrdinalIgnoreCase) Then Return New OperandValue(False)
-                If name.Equals("Null", StringComparison.OrdinalIgnoreCase) Then Return New OperandValue(Nothing)
                 If Symbol("(") Then
                     Expect(")")
                     If Not name.Equals("Count", StringComparison.OrdinalIgnoreCase) Then Throw Failure("unknown function " & name)
-                    Return New AggregateOperand(Nothing, Nothing, True)
+                    Return New AggregateOperand(Nothing, Nothing)
                 End If
                 Return ParseCollectionCondition(name)
             End If
             Throw Failure("operand expected")
         End Function
 
-        ''' <summary>A property, or [Collection][condition] with an optional .Count() after it.</summary>
+        ''' <summary>A property, or [Collection][condition].</summary>
         Private Function ParseCollectionCondition(name As String) As CriteriaOperator
             If Current() <> "["c Then Return New OperandProperty(name)
             _pos += 1
-            Dim condition As CriteriaOperator = Nothing
-            If Current() <> "]"c Then condition = ParseOr()
+            Dim condition = ParseOr()
             Expect("]")
-            Dim start = _pos
-            If Symbol(".") AndAlso Keyword("Count") AndAlso Symbol("(") AndAlso Symbol(")") Then Return New AggregateOperand(name, condition, True)
-            _pos = start
-            Return New AggregateOperand(name, condition, False)
+            Return New AggregateOperand(name, condition)
         End Function
 
         Private Function ReadString() As String
@@ -499,17 +478,12 @@ Namespace DevExpress.Data.Filtering
             Loop
         End Function
 
-        Private Function ReadNumber() As Object
+        Private Function ReadNumber() As Integer
             Dim start = _pos
-            _pos += 1
-            While _pos < _text.Length AndAlso (Char.IsDigit(_text(_pos)) OrElse _text(_pos) = "."c)
+            While _pos < _text.Length AndAlso Char.IsDigit(_text(_pos))
                 _pos += 1
             End While
-            Dim text = _text.Substring(start, _pos - start)
-            If text.Contains(".") Then Return Double.Parse(text, CultureInfo.InvariantCulture)
-            Dim value = Long.Parse(text, CultureInfo.InvariantCulture)
-            If value >= Integer.MinValue AndAlso value <= Integer.MaxValue Then Return CInt(value)
-            Return value
+            Return Integer.Parse(_text.Substring(start, _pos - start), CultureInfo.InvariantCulture)
         End Function
     End Class
 End Namespace

@@ -13,25 +13,18 @@ Namespace DevExpress.Xpo.DB
         DatabaseAndSchema
         SchemaOnly
         None
-        SchemaAlreadyExists
     End Enum
 
     Public Enum SortingDirection
         Ascending
-        Descending
     End Enum
 
     Public Enum DBColumnType
         [Boolean]
-        [Byte]
-        [Char]
-        [Decimal]
         [Double]
         [Single]
         Int16
-        UInt16
         Int32
-        Int64
         [String]
         DateTime
         Guid
@@ -183,18 +176,7 @@ Namespace DevExpress.Xpo.DB
         Friend Sub RegisterClass(ci As XPClassInfo)
             Dim st = GetTable(ci.TableName)
             For Each m In ci.Members
-                If Not st.Table.Columns.Any(Function(c) c.Name = m.Name) Then
-                    ' As an Access database reads them back: a Char is text of one character, a
-                    ' UInt16 a long integer.
-                    Select Case m.ColumnType
-                        Case DBColumnType.Char
-                            st.Table.Columns.Add(New DBColumn(m.Name, DBColumnType.String, If(m.Size = 0, 1, m.Size)))
-                        Case DBColumnType.UInt16
-                            st.Table.Columns.Add(New DBColumn(m.Name, DBColumnType.Int32, m.Size))
-                        Case Else
-                            st.Table.Columns.Add(New DBColumn(m.Name, m.ColumnType, m.Size))
-                    End Select
-                End If
+                If Not st.Table.Columns.Any(Function(c) c.Name = m.Name) Then st.Table.Columns.Add(New DBColumn(m.Name, m.ColumnType, m.Size))
             Next
         End Sub
 
@@ -258,12 +240,13 @@ Namespace DevExpress.Xpo.DB
             If type Is GetType(Char) Then Return ChrW(CInt(text))
             If type Is GetType(DateTime) Then Return DateTime.Parse(text, CultureInfo.InvariantCulture, DateTimeStyles.RoundtripKind)
             If type Is GetType(Guid) Then Return New Guid(text)
-            If type Is GetType(Boolean) Then Return Boolean.Parse(text)
             Return Convert.ChangeType(text, type, CultureInfo.InvariantCulture)
         End Function
 
+        ''' <summary>As an Access database reads them back: a Char is text of one character, a UInt16 a long integer.</summary>
         Friend Shared Function ColumnTypeOf(type As Type) As DBColumnType
-            If GetType(XPBaseObject).IsAssignableFrom(type) Then Return DBColumnType.Int32
+            If GetType(XPBaseObject).IsAssignableFrom(type) OrElse type Is GetType(UShort) Then Return DBColumnType.Int32
+            If type Is GetType(Char) Then Return DBColumnType.String
             Dim name = type.Name
             If [Enum].IsDefined(GetType(DBColumnType), name) Then Return CType([Enum].Parse(GetType(DBColumnType), name), DBColumnType)
             Return DBColumnType.Unknown

@@ -53,16 +53,14 @@ Namespace DevExpress.Xpo
 
     Public Enum MapInheritanceType
         ParentTable
-        OwnTable
     End Enum
 
+    ''' <summary>Every class is stored in its topmost persistent base class's table (see XPClassInfo).</summary>
     <AttributeUsage(AttributeTargets.Class)>
     Public NotInheritable Class MapInheritanceAttribute
         Inherits Attribute
-        Public ReadOnly MapType As MapInheritanceType
 
         Public Sub New(mapType As MapInheritanceType)
-            Me.MapType = mapType
         End Sub
     End Class
 
@@ -74,13 +72,12 @@ Namespace DevExpress.Xpo
         [Default] = AllowNew Or AllowRemove
     End Enum
 
+    ''' <summary>The program sorts ascending only.</summary>
     Public Class SortProperty
         Public ReadOnly PropertyName As String
-        Public ReadOnly Direction As SortingDirection
 
         Public Sub New(propertyName As String, direction As SortingDirection)
             Me.PropertyName = propertyName
-            Me.Direction = direction
         End Sub
     End Class
 
@@ -112,17 +109,11 @@ Namespace DevExpress.Xpo
     End Class
 
     Public Class SimpleDataLayer
-        Friend ReadOnly Provider As AccessConnectionProvider
+        Public ReadOnly Property ConnectionProvider As AccessConnectionProvider
 
         Friend Sub New(provider As AccessConnectionProvider)
-            Me.Provider = provider
+            ConnectionProvider = provider
         End Sub
-
-        Public ReadOnly Property ConnectionProvider As AccessConnectionProvider
-            Get
-                Return Provider
-            End Get
-        End Property
 
         ''' <summary>Always Nothing: no database connection stands behind the file (Mono has no OleDb).</summary>
         Public ReadOnly Property Connection As IDbConnection
@@ -225,12 +216,7 @@ Namespace DevExpress.Xpo
         End Function
 
         Public Sub SetMemberValue(propertyName As String, newValue As Object)
-            Dim p = ObjectPath.FindProperty(Me.GetType(), propertyName)
-            If newValue Is Nothing OrElse TypeOf newValue Is DBNull Then
-                p.SetValue(Me, Nothing, Nothing)
-            Else
-                p.SetValue(Me, CTypeDynamic(newValue, p.PropertyType), Nothing)
-            End If
+            ObjectPath.SetValue(Me, propertyName, newValue)
         End Sub
 
         ''' <summary>Marks the object changed and keeps the other side of an association in step.</summary>
@@ -342,7 +328,7 @@ Namespace DevExpress.Xpo
             Dim obj As XPBaseObject = Nothing
             If Not Identity(ci.TableName).TryGetValue(Convert.ToInt32(id), obj) Then
                 If Layer Is Nothing Then Return Nothing
-                Dim row = Layer.Provider.GetRow(ci.TableName, Convert.ToInt32(id))
+                Dim row = Layer.ConnectionProvider.GetRow(ci.TableName, Convert.ToInt32(id))
                 If row Is Nothing OrElse XPClassInfo.FindType(row.TypeName) Is Nothing Then Return Nothing
                 obj = Load(ci.TableName, row)
             End If
@@ -360,7 +346,7 @@ Namespace DevExpress.Xpo
         ''' <summary>Only Count() is known: the number of objects of the type that fit the criteria.</summary>
         Public Function Evaluate(objectType As Type, expression As CriteriaOperator, criteria As CriteriaOperator) As Object
             Dim aggregate = TryCast(expression, AggregateOperand)
-            If aggregate Is Nothing OrElse Not aggregate.IsCount OrElse aggregate.CollectionProperty IsNot Nothing Then
+            If aggregate Is Nothing OrElse aggregate.CollectionProperty IsNot Nothing Then
                 Throw New NotSupportedException("Only Count() can be evaluated.")
             End If
             Return Query(objectType, criteria).Count
@@ -372,8 +358,7 @@ Namespace DevExpress.Xpo
 
         ''' <summary>Deletes the object and the objects of its Aggregated collections; a Session writes at once.</summary>
         Public Sub Delete(theObject As Object)
-            MarkDeleted(CType(theObject, XPBaseObject))
-            If Not TypeOf Me Is UnitOfWork Then Flush(New List(Of XPBaseObject), DeletedObjects.ToList())
+            Delete(New Object() {theObject})
         End Sub
 
         Public Sub Delete(objects As ICollection)
@@ -417,7 +402,7 @@ Namespace DevExpress.Xpo
 
         Friend Sub ReloadObject(obj As XPBaseObject)
             ChangedObjects.Remove(obj)
-            Dim row = If(obj.Key > 0 AndAlso Layer IsNot Nothing, Layer.Provider.GetRow(TableOf(obj), obj.Key), Nothing)
+            Dim row = If(obj.Key > 0 AndAlso Layer IsNot Nothing, Layer.ConnectionProvider.GetRow(TableOf(obj), obj.Key), Nothing)
             If row IsNot Nothing Then ApplyRow(obj, row)
             obj.ResetCollections()
         End Sub
@@ -427,8 +412,8 @@ Namespace DevExpress.Xpo
             Dim result As New List(Of XPBaseObject)
             If Layer Is Nothing Then Return result
             Dim ci = XPClassInfo.Get(classType)
-            Layer.Provider.RegisterClass(ci)
-            For Each row In Layer.Provider.SelectRows(ci.TableName)
+            Layer.ConnectionProvider.RegisterClass(ci)
+            For Each row In Layer.ConnectionProvider.SelectRows(ci.TableName)
                 Dim type = XPClassInfo.FindType(row.TypeName)
                 If type Is Nothing OrElse Not classType.IsAssignableFrom(type) Then Continue For
                 Dim obj = Load(ci.TableName, row)
@@ -445,7 +430,7 @@ Namespace DevExpress.Xpo
             Dim elementInfo = XPClassInfo.Get(member.ElementType)
             Dim back = elementInfo.FindAssociation(member.AssociationName)
             If owner.Key > 0 AndAlso Layer IsNot Nothing Then
-                For Each row In Layer.Provider.RowsReferencing(elementInfo.TableName, back.Name, owner.Key)
+                For Each row In Layer.ConnectionProvider.RowsReferencing(elementInfo.TableName, back.Name, owner.Key)
                     Dim type = XPClassInfo.FindType(row.TypeName)
                     If type IsNot Nothing AndAlso member.ElementType.IsAssignableFrom(type) Then Load(elementInfo.TableName, row)
                 Next
@@ -518,7 +503,7 @@ Namespace DevExpress.Xpo
         Friend Sub Flush(saves As List(Of XPBaseObject), deletes As List(Of XPBaseObject))
             If saves.Count = 0 AndAlso deletes.Count = 0 Then Return
             If Layer Is Nothing Then Throw New InvalidOperationException("No data layer is set (XpoDefault.DataLayer).")
-            Dim provider = Layer.Provider
+            Dim provider = Layer.ConnectionProvider
             Dim assigned As New List(Of XPBaseObject)
             Try
                 For Each obj In saves
@@ -556,7 +541,7 @@ Namespace DevExpress.Xpo
             DeletedObjects.Clear()
             For Each obj In touched
                 obj.Deleted = False
-                Dim row = Layer?.Provider.GetRow(TableOf(obj), obj.Key)
+                Dim row = Layer?.ConnectionProvider.GetRow(TableOf(obj), obj.Key)
                 If row IsNot Nothing Then ApplyRow(obj, row)
             Next
             For Each map In _identity.Values
@@ -614,7 +599,6 @@ Namespace DevExpress.Xpo
         Private _session As Session
         Private _objectType As Type
         Private _criteria As CriteriaOperator
-        Private _criteriaString As String
         Private _sorting As New SortingCollection
         Private _loadingEnabled As Boolean = True
         Private ReadOnly _owner As XPBaseObject
@@ -636,11 +620,10 @@ Namespace DevExpress.Xpo
             _objectType = member.ElementType
         End Sub
 
-        Friend Sub Init(session As Session, objectType As Type, criteria As CriteriaOperator, sortProperties As SortProperty(), loadingEnabled As Boolean)
+        Friend Sub Init(session As Session, objectType As Type, criteria As CriteriaOperator, loadingEnabled As Boolean)
             _session = session
             _objectType = objectType
             _criteria = criteria
-            If sortProperties IsNot Nothing Then _sorting.AddRange(sortProperties)
             _loadingEnabled = loadingEnabled
         End Sub
 
@@ -667,24 +650,20 @@ Namespace DevExpress.Xpo
 
         Public Property Criteria As CriteriaOperator
             Get
-                If _criteria Is Nothing AndAlso Not String.IsNullOrEmpty(_criteriaString) Then _criteria = CriteriaOperator.Parse(_criteriaString)
                 Return _criteria
             End Get
             Set(value As CriteriaOperator)
                 _criteria = value
-                _criteriaString = Nothing
                 Invalidate()
             End Set
         End Property
 
         Public Property CriteriaString As String
             Get
-                Return If(_criteria Is Nothing, _criteriaString, _criteria.ToString())
+                Return _criteria?.ToString()
             End Get
             Set(value As String)
-                _criteriaString = value
-                _criteria = Nothing
-                Invalidate()
+                Criteria = CriteriaOperator.Parse(value)
             End Set
         End Property
 
@@ -736,12 +715,7 @@ Namespace DevExpress.Xpo
             For Each sp In _sorting
                 Dim path = sp.PropertyName
                 Dim key As Func(Of Object, Object) = Function(o) ObjectPath.GetValue(o, path)
-                Dim ascending = sp.Direction = SortingDirection.Ascending
-                If ordered Is Nothing Then
-                    ordered = If(ascending, _list.OrderBy(key, byValue), _list.OrderByDescending(key, byValue))
-                Else
-                    ordered = If(ascending, ordered.ThenBy(key, byValue), ordered.ThenByDescending(key, byValue))
-                End If
+                ordered = If(ordered Is Nothing, _list.OrderBy(key, byValue), ordered.ThenBy(key, byValue))
             Next
             If ordered IsNot Nothing Then _list = ordered.ToList()
         End Sub
@@ -962,23 +936,24 @@ Namespace DevExpress.Xpo
         End Sub
 
         Public Sub New(objType As Type)
-            Init(Nothing, objType, Nothing, Nothing, True)
+            Init(Nothing, objType, Nothing, True)
         End Sub
 
         Public Sub New(objType As Type, criteria As CriteriaOperator)
-            Init(Nothing, objType, criteria, Nothing, True)
+            Init(Nothing, objType, criteria, True)
         End Sub
 
         Public Sub New(session As Session, objType As Type)
-            Init(session, objType, Nothing, Nothing, True)
+            Init(session, objType, Nothing, True)
         End Sub
 
         Public Sub New(session As Session, objType As Type, criteria As CriteriaOperator, ParamArray sortProperties As SortProperty())
-            Init(session, objType, criteria, sortProperties, True)
+            Init(session, objType, criteria, True)
+            Sorting.AddRange(sortProperties)
         End Sub
 
         Public Sub New(session As Session, objType As Type, loadingEnabled As Boolean)
-            Init(session, objType, Nothing, Nothing, loadingEnabled)
+            Init(session, objType, Nothing, loadingEnabled)
         End Sub
     End Class
 
@@ -986,8 +961,8 @@ Namespace DevExpress.Xpo
         Inherits XPBaseCollection
         Implements IEnumerable(Of T)
 
-        Public Sub New(session As Session, criteria As CriteriaOperator, ParamArray sortProperties As SortProperty())
-            Init(session, GetType(T), criteria, sortProperties, True)
+        Public Sub New(session As Session, criteria As CriteriaOperator)
+            Init(session, GetType(T), criteria, True)
         End Sub
 
         Friend Sub New(session As Session, owner As XPBaseObject, member As XPMemberInfo)
@@ -1072,12 +1047,7 @@ Namespace DevExpress.Xpo
 
         ''' <summary>Sets the member; an object outside a UnitOfWork is then saved, as a grid's row edit does.</summary>
         Public Overrides Sub SetValue(component As Object, value As Object)
-            Dim p = ObjectPath.FindProperty(component.GetType(), Name)
-            If value Is Nothing OrElse TypeOf value Is DBNull Then
-                p.SetValue(component, Nothing, Nothing)
-            Else
-                p.SetValue(component, CTypeDynamic(value, p.PropertyType), Nothing)
-            End If
+            ObjectPath.SetValue(component, Name, value)
             Dim obj = TryCast(component, XPBaseObject)
             If obj IsNot Nothing AndAlso Not TypeOf obj.Session Is UnitOfWork AndAlso Not obj.IsDeleted Then obj.Save()
             OnValueChanged(component, EventArgs.Empty)
@@ -1190,6 +1160,8 @@ Namespace DevExpress.Xpo.Metadata
             ColumnType = AccessConnectionProvider.ColumnTypeOf(p.PropertyType)
             If p.PropertyType Is GetType(String) Then
                 Size = p.GetCustomAttributes(GetType(SizeAttribute), True).Cast(Of SizeAttribute)().Select(Function(a) a.Size).DefaultIfEmpty(100).First()
+            ElseIf p.PropertyType Is GetType(Char) Then
+                Size = 1
             End If
             If p.PropertyType.IsGenericType Then ElementType = p.PropertyType.GetGenericArguments()(0)
         End Sub

@@ -25,7 +25,3 @@ Namespace InTheHand.Net.Sockets
     End Class
 
 End Namespace
-
-Namespace InTheHand.Net.Bluetooth
-    ' Imported by MainForm; none of its types is used.
-End Namespace
