@@ -168,9 +168,7 @@ Namespace DevExpress.XtraCharts
     End Class
 
     Public Class RectangleIndents
-        Public Property Left As Integer = 5
         Public Property Top As Integer = 5
-        Public Property Right As Integer = 5
         Public Property Bottom As Integer = 5
     End Class
 

@@ -53,28 +53,19 @@ Namespace DevExpress.XtraCharts
                 Dim font As Font = If(t.Font, New Font(chart.Font.FontFamily, 11, FontStyle.Bold))
                 Dim size As SizeF = g.MeasureString(t.Text, font)
                 Dim h As Integer = CInt(size.Height) + 2
-                Select Case t.Dock
-                    Case ChartTitleDockStyle.Left, ChartTitleDockStyle.Right
-                        Dim x As Integer = If(t.Dock = ChartTitleDockStyle.Left, area.Left, area.Right - h)
-                        Dim state = g.Save()
-                        g.TranslateTransform(x, area.Top + area.Height / 2.0F)
-                        g.RotateTransform(-90)
-                        g.DrawString(t.Text, font, Brushes.Black, -size.Width / 2, 0)
-                        g.Restore(state)
-                        If t.Dock = ChartTitleDockStyle.Left Then area.X += h
-                        area.Width -= h
-                    Case ChartTitleDockStyle.Bottom
-                        g.DrawString(t.Text, font, Brushes.Black, area.Left + (area.Width - size.Width) / 2, area.Bottom - h)
-                        area.Height -= h
-                    Case Else
-                        g.DrawString(t.Text, font, Brushes.Black, area.Left + (area.Width - size.Width) / 2, area.Top)
-                        area.Y += h
-                        area.Height -= h
-                End Select
+                If t.Dock = ChartTitleDockStyle.Left Then
+                    DrawUpwards(g, t.Text, font, area.Left, area.Top + area.Height / 2.0F)
+                    area.X += h
+                    area.Width -= h
+                Else
+                    g.DrawString(t.Text, font, Brushes.Black, area.Left + (area.Width - size.Width) / 2, area.Top)
+                    area.Y += h
+                    area.Height -= h
+                End If
             Next
         End Sub
 
-        ''' <summary>One or more rows of items at the top or bottom, aligned as the legend says.</summary>
+        ''' <summary>One or more rows of items at the top, aligned as the legend says.</summary>
         Private Shared Sub DrawLegend(chart As ChartControl, g As Graphics, ByRef area As Rectangle,
                                       markerImages As Dictionary(Of Series, CustomDrawSeriesEventArgs))
             chart.LegendHitAreas.Clear()
@@ -107,14 +98,12 @@ Namespace DevExpress.XtraCharts
             Next
             rows.Add(row)
 
-            Dim atBottom As Boolean = chart.Legend.AlignmentVertical = LegendAlignmentVertical.Bottom OrElse
-                                      chart.Legend.AlignmentVertical = LegendAlignmentVertical.BottomOutside
-            Dim y As Integer = If(atBottom, area.Bottom - rows.Count * rowHeight, area.Top)
+            Dim y As Integer = area.Top
             For Each r In rows
                 Dim total As Integer = r.Sum(Function(p) p.Value)
                 Dim x As Integer
                 Select Case chart.Legend.AlignmentHorizontal
-                    Case LegendAlignmentHorizontal.Left, LegendAlignmentHorizontal.LeftOutside
+                    Case LegendAlignmentHorizontal.LeftOutside
                         x = area.Left
                     Case LegendAlignmentHorizontal.Center
                         x = area.Left + (area.Width - total) \ 2
@@ -147,7 +136,7 @@ Namespace DevExpress.XtraCharts
                 Next
                 y += rowHeight
             Next
-            If Not atBottom Then area.Y += rows.Count * rowHeight
+            area.Y += rows.Count * rowHeight
             area.Height -= rows.Count * rowHeight
         End Sub
 
@@ -201,29 +190,16 @@ Namespace DevExpress.XtraCharts
             If hover.HasValue AndAlso d.PlotBounds.Contains(hover.Value) Then DrawCrosshair(chart, d, g, shown, hover.Value, font)
         End Sub
 
-        ''' <summary>Qualitative arguments in order of appearance, or a numeric X range; the Y range.</summary>
+        ''' <summary>The arguments in order of appearance; the Y range.</summary>
         Private Shared Sub SetScales(d As XYDiagram2D, shown As List(Of Series))
             d.Categories.Clear()
-            d.Qualitative = shown.Count = 0 OrElse shown.Any(Function(s) s.ArgumentScaleType = ScaleType.Qualitative)
-            Dim xs As New List(Of Double), ys As New List(Of Double)
+            Dim ys As New List(Of Double)
             For Each s In shown
                 For Each p As SeriesPoint In s.Points
                     If Not d.Categories.Contains(p.Argument) Then d.Categories.Add(p.Argument)
-                    If Not Double.IsNaN(p.NumericalArgument) Then xs.Add(d.ScaleX(p.NumericalArgument))
                     ys.AddRange(p.Values.Where(Function(v) Not Double.IsNaN(v)))
                 Next
             Next
-            If xs.Count = 0 Then d.Qualitative = True
-            If Not d.Qualitative Then
-                If Not TryRange(d.AxisX.WholeRange, d.XMin, d.XMax) Then
-                    d.XMin = xs.Min()
-                    d.XMax = xs.Max()
-                Else
-                    d.XMin = d.ScaleX(d.XMin)
-                    d.XMax = d.ScaleX(d.XMax)
-                End If
-                Pad(d.XMin, d.XMax)
-            End If
             If Not TryRange(d.AxisY.VisualRange, d.YMin, d.YMax) AndAlso Not TryRange(d.AxisY.WholeRange, d.YMin, d.YMax) Then
                 For Each c As ConstantLine In d.AxisY.ConstantLines
                     If c.Visible AndAlso c.AxisValue IsNot Nothing Then ys.Add(SeriesPoint.ToDouble(c.AxisValue))
@@ -272,23 +248,9 @@ Namespace DevExpress.XtraCharts
                 n += 1
             End While
 
-            Dim labels As New List(Of KeyValuePair(Of Single, String))
-            If d.Qualitative Then
-                For Each c In d.Categories
-                    labels.Add(New KeyValuePair(Of Single, String)(d.MapX(c), c))
-                Next
-            Else
-                Dim stepX As Double = NiceStep((d.XMax - d.XMin) / 6)
-                Dim x As Double = Math.Ceiling(d.XMin / stepX) * stepX
-                While x <= d.XMax AndAlso labels.Count < 50
-                    Dim shownValue As Double = If(d.AxisX.Logarithmic, Math.Pow(d.AxisX.LogarithmicBase, x), x)
-                    labels.Add(New KeyValuePair(Of Single, String)(CSng(plot.Left + (x - d.XMin) / (d.XMax - d.XMin) * plot.Width), Math.Round(shownValue, 3).ToString()))
-                    x += stepX
-                End While
-            End If
-            For Each l In labels
-                Dim size = g.MeasureString(l.Value, xFont)
-                g.DrawString(l.Value, xFont, Brushes.Black, l.Key - size.Width / 2, plot.Bottom + 2)
+            For Each c In d.Categories
+                Dim size = g.MeasureString(c, xFont)
+                g.DrawString(c, xFont, Brushes.Black, d.MapX(c) - size.Width / 2, plot.Bottom + 2)
             Next
 
             If xTitle Then
@@ -296,15 +258,17 @@ Namespace DevExpress.XtraCharts
                 Dim size = g.MeasureString(d.AxisX.Title.Text, f)
                 g.DrawString(d.AxisX.Title.Text, f, Brushes.Black, plot.Left + (plot.Width - size.Width) / 2, plot.Bottom + 18)
             End If
-            If yTitle Then
-                Dim f As Font = If(d.AxisY.Title.Font, font)
-                Dim size = g.MeasureString(d.AxisY.Title.Text, f)
-                Dim state = g.Save()
-                g.TranslateTransform(plot.Left - 58, plot.Top + plot.Height / 2.0F)
-                g.RotateTransform(-90)
-                g.DrawString(d.AxisY.Title.Text, f, Brushes.Black, -size.Width / 2, 0)
-                g.Restore(state)
-            End If
+            If yTitle Then DrawUpwards(g, d.AxisY.Title.Text, If(d.AxisY.Title.Font, font), plot.Left - 58, plot.Top + plot.Height / 2.0F)
+        End Sub
+
+        ''' <summary>Text turned to read upwards, its top edge at x and its middle at y.</summary>
+        Private Shared Sub DrawUpwards(g As Graphics, text As String, font As Font, x As Single, y As Single)
+            Dim size As SizeF = g.MeasureString(text, font)
+            Dim state = g.Save()
+            g.TranslateTransform(x, y)
+            g.RotateTransform(-90)
+            g.DrawString(text, font, Brushes.Black, -size.Width / 2, 0)
+            g.Restore(state)
         End Sub
 
         Private Shared Function NiceStep(rough As Double) As Double
@@ -334,11 +298,11 @@ Namespace DevExpress.XtraCharts
         ''' <summary>The points that have a value, in the order they lie along X.</summary>
         Private Shared Function DrawablePoints(d As XYDiagram2D, s As Series) As List(Of SeriesPoint)
             Return s.Points.Where(Function(p) p.Values.Count > 0 AndAlso Not Double.IsNaN(p.Values(0))) _
-                           .OrderBy(Function(p) d.MapX(If(d.Qualitative, CObj(p.Argument), p.NumericalArgument))).ToList()
+                           .OrderBy(Function(p) PointX(d, p)).ToList()
         End Function
 
         Private Shared Function PointX(d As XYDiagram2D, p As SeriesPoint) As Single
-            Return d.MapX(If(d.Qualitative, CObj(p.Argument), p.NumericalArgument))
+            Return d.MapX(p.Argument)
         End Function
 
         Private Shared Sub DrawRangeArea(chart As ChartControl, d As XYDiagram2D, g As Graphics, s As Series)
@@ -365,7 +329,7 @@ Namespace DevExpress.XtraCharts
 
         Private Shared Sub DrawBars(chart As ChartControl, d As XYDiagram2D, g As Graphics, s As Series, index As Integer, count As Integer)
             Dim view = CType(s.View, SideBySideBarSeriesView)
-            Dim slots As Integer = Math.Max(1, If(d.Qualitative, d.Categories.Count, s.Points.Count))
+            Dim slots As Integer = Math.Max(1, d.Categories.Count)
             Dim width As Single = CSng(view.BarWidth * d.PlotBounds.Width / slots / count)
             Dim zero As Single = d.MapY(Math.Min(Math.Max(0, d.YMin), d.YMax))
             For Each p In DrawablePoints(d, s)
@@ -418,12 +382,6 @@ Namespace DevExpress.XtraCharts
                     Case MarkerKind.Plus
                         g.DrawLine(pen, c.X - h, c.Y, c.X + h, c.Y)
                         g.DrawLine(pen, c.X, c.Y - h, c.X, c.Y + h)
-                    Case MarkerKind.Square
-                        g.FillRectangle(b, c.X - h, c.Y - h, 2 * h, 2 * h)
-                    Case MarkerKind.Diamond
-                        g.FillPolygon(b, {New PointF(c.X, c.Y - h), New PointF(c.X + h, c.Y), New PointF(c.X, c.Y + h), New PointF(c.X - h, c.Y)})
-                    Case MarkerKind.Triangle
-                        g.FillPolygon(b, {New PointF(c.X, c.Y - h), New PointF(c.X + h, c.Y + h), New PointF(c.X - h, c.Y + h)})
                     Case MarkerKind.InvertedTriangle
                         g.FillPolygon(b, {New PointF(c.X - h, c.Y - h), New PointF(c.X + h, c.Y - h), New PointF(c.X, c.Y + h)})
                     Case Else
@@ -441,8 +399,6 @@ Namespace DevExpress.XtraCharts
             If Not c.Visible OrElse c.AxisValue Is Nothing Then Return
             Dim y As Single = d.MapY(SeriesPoint.ToDouble(c.AxisValue))
             Using pen As New Pen(ConstantLineColor(c), Math.Max(1, c.LineStyle.Thickness))
-                If c.LineStyle.DashStyle = DashStyle.Dash Then pen.DashStyle = Drawing2D.DashStyle.Dash
-                If c.LineStyle.DashStyle = DashStyle.Dot Then pen.DashStyle = Drawing2D.DashStyle.Dot
                 g.DrawLine(pen, d.PlotBounds.Left, y, d.PlotBounds.Right, y)
             End Using
         End Sub

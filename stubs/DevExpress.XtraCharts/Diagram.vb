@@ -26,8 +26,6 @@ Namespace DevExpress.XtraCharts
         ' The layout of the last drawing: the plot area, the arguments along X and the Y range.
         Friend PlotBounds As Rectangle
         Friend Categories As New List(Of String)
-        Friend Qualitative As Boolean = True
-        Friend XMin As Double, XMax As Double
         Friend YMin As Double, YMax As Double = 1
 
         ''' <summary>Where an argument and a value were drawn, in the chart control's pixels.</summary>
@@ -35,19 +33,11 @@ Namespace DevExpress.XtraCharts
             Return New ControlCoordinates(New Point(CInt(MapX(argument)), CInt(MapY(value))))
         End Function
 
+        ''' <summary>Every series of the program has qualitative arguments: each argument has an equal slot, in order.</summary>
         Friend Function MapX(argument As Object) As Single
-            If Qualitative Then
-                Dim i As Integer = Categories.IndexOf(Convert.ToString(argument))
-                If Categories.Count = 0 Then Return PlotBounds.Left
-                Return CSng(PlotBounds.Left + (i + 0.5) * PlotBounds.Width / Categories.Count)
-            End If
-            Dim x As Double = ScaleX(SeriesPoint.ToDouble(argument))
-            Return CSng(PlotBounds.Left + (x - XMin) / (XMax - XMin) * PlotBounds.Width)
-        End Function
-
-        Friend Function ScaleX(x As Double) As Double
-            If AxisX.Logarithmic AndAlso x > 0 Then Return Math.Log(x, AxisX.LogarithmicBase)
-            Return x
+            Dim i As Integer = Categories.IndexOf(Convert.ToString(argument))
+            If Categories.Count = 0 Then Return PlotBounds.Left
+            Return CSng(PlotBounds.Left + (i + 0.5) * PlotBounds.Width / Categories.Count)
         End Function
 
         Friend Function MapY(value As Double) As Single
@@ -151,10 +141,7 @@ Namespace DevExpress.XtraCharts
         Public Property LineStyle As New LineStyle With {.Thickness = 1}
         Public Property Title As New ConstantLineTitle
 
-        Public Property AxisValueSerializable As String
-            Get
-                Return Convert.ToString(AxisValue, Globalization.CultureInfo.InvariantCulture)
-            End Get
+        Public WriteOnly Property AxisValueSerializable As String
             Set(value As String)
                 AxisValue = Double.Parse(value, Globalization.CultureInfo.InvariantCulture)
             End Set

@@ -18,31 +18,17 @@ Namespace DevExpress.XtraCharts
 
     Public Class SeriesPoint
         Public Sub New(arg As Object, values As Object())
-            SetArgument(arg)
-            Me.Values = New List(Of Double)
-            For Each v As Object In values
-                Me.Values.Add(ToDouble(v))
-            Next
+            Argument = If(arg Is Nothing, "", Convert.ToString(arg))
+            NumericalArgument = ToDouble(arg)
+            Me.Values = values.Select(AddressOf ToDouble).ToList()
         End Sub
 
         ''' <summary>The argument as shown on a qualitative axis.</summary>
-        Public Property Argument As String
-        Public Property NumericalArgument As Double
-        Public Property Values As List(Of Double)
+        Public ReadOnly Property Argument As String
+        Public ReadOnly Property NumericalArgument As Double
+        Public ReadOnly Property Values As List(Of Double)
         ''' <summary>The data row a bound point came from, or what the program stores there.</summary>
         Public Property Tag As Object
-
-        Private Sub SetArgument(arg As Object)
-            Argument = If(arg Is Nothing, "", Convert.ToString(arg))
-            Dim d As Double
-            If arg IsNot Nothing AndAlso Not TypeOf arg Is String AndAlso TypeOf arg Is IConvertible Then
-                NumericalArgument = Convert.ToDouble(arg)
-            ElseIf Double.TryParse(Argument, d) Then
-                NumericalArgument = d
-            Else
-                NumericalArgument = Double.NaN
-            End If
-        End Sub
 
         Friend Shared Function ToDouble(v As Object) As Double
             If v Is Nothing OrElse TypeOf v Is DBNull Then Return Double.NaN

@@ -136,12 +136,7 @@ Namespace DevExpress.XtraGrid.Columns
 
     Public Class GridColumnSortInfo
         Public Sub New(column As GridColumn, sortOrder As DevExpress.Data.ColumnSortOrder)
-            Me.Column = column
-            Me.SortOrder = sortOrder
         End Sub
-
-        Public Property Column As GridColumn
-        Public Property SortOrder As DevExpress.Data.ColumnSortOrder
     End Class
 
 End Namespace

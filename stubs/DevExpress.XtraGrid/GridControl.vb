@@ -17,9 +17,7 @@ Namespace DevExpress.XtraGrid
 
     Public Enum ColumnSortMode
         [Default] = 0
-        Value = 1
         DisplayText = 2
-        Custom = 3
     End Enum
 
     ''' <summary>A node of the grid's level tree (master-detail relations; not shown here).</summary>
@@ -167,15 +165,11 @@ Namespace DevExpress.XtraGrid
             If _initCount > 0 OrElse _updateCount > 0 Then Return
             HideEditor()
             Dim n As Integer = If(ColumnCount = 0, 0, ListCount)
-            _inInput += 1
-            Try
-                RowCount = 0
-                RowCount = n
-                If n > 0 Then FocusCell(Math.Max(0, Math.Min(focusRow, n - 1)), -1)
-            Finally
-                _inInput -= 1
-            End Try
-            NotifyChanges()
+            AsInput(Sub()
+                        RowCount = 0
+                        RowCount = n
+                        If n > 0 Then FocusCell(Math.Max(0, Math.Min(focusRow, n - 1)), -1)
+                    End Sub)
         End Sub
 
         Private Sub ListChanged(sender As Object, e As ListChangedEventArgs)
@@ -198,19 +192,15 @@ Namespace DevExpress.XtraGrid
                 Case ListChangedType.ItemAdded, ListChangedType.ItemDeleted
                     If _initCount > 0 OrElse _updateCount > 0 OrElse ColumnCount = 0 Then Return
                     HideEditor()
-                    _inInput += 1
-                    Try
-                        RowCount = ListCount
-                        If e.ListChangedType = ListChangedType.ItemAdded AndAlso e.NewIndex >= 0 AndAlso e.NewIndex < RowCount Then
-                            FocusCell(e.NewIndex, -1)
-                        ElseIf CurrentCell Is Nothing AndAlso RowCount > 0 Then
-                            FocusCell(Math.Min(e.NewIndex, RowCount - 1), -1)
-                        End If
-                    Finally
-                        _inInput -= 1
-                    End Try
-                    Invalidate()
-                    NotifyChanges()
+                    AsInput(Sub()
+                                RowCount = ListCount
+                                If e.ListChangedType = ListChangedType.ItemAdded AndAlso e.NewIndex >= 0 AndAlso e.NewIndex < RowCount Then
+                                    FocusCell(e.NewIndex, -1)
+                                ElseIf CurrentCell Is Nothing AndAlso RowCount > 0 Then
+                                    FocusCell(Math.Min(e.NewIndex, RowCount - 1), -1)
+                                End If
+                                Invalidate()
+                            End Sub)
                 Case ListChangedType.PropertyDescriptorAdded, ListChangedType.PropertyDescriptorChanged, ListChangedType.PropertyDescriptorDeleted
                     _typedFields.Clear()
                     Invalidate()
@@ -382,15 +372,11 @@ Namespace DevExpress.XtraGrid
             If row < 0 OrElse row >= RowCount Then Return
             If ColumnCount = 0 Then Return
             If column < 0 OrElse column >= ColumnCount Then column = Math.Max(0, CurrentCellAddress.X)
-            _inInput += 1
-            Try
-                CurrentCell = Rows(row).Cells(column)
-                ClearSelection()
-                Rows(row).Selected = True
-            Finally
-                _inInput -= 1
-            End Try
-            NotifyChanges()
+            AsInput(Sub()
+                        CurrentCell = Rows(row).Cells(column)
+                        ClearSelection()
+                        Rows(row).Selected = True
+                    End Sub)
         End Sub
 
         Friend Function SelectedRowHandles() As Integer()
@@ -447,16 +433,23 @@ Namespace DevExpress.XtraGrid
         Friend Sub KeepFocus(action As Action)
             Dim row As Integer = CurrentCellAddress.Y
             Dim selection As Integer() = SelectedRowHandles()
+            AsInput(Sub()
+                        action()
+                        If row >= 0 AndAlso row < RowCount AndAlso ColumnCount > 0 Then
+                            If CurrentCellAddress.Y <> row Then CurrentCell = Rows(row).Cells(Math.Max(0, CurrentCellAddress.X))
+                            ClearSelection()
+                            For Each r As Integer In selection
+                                If r < RowCount Then Rows(r).Selected = True
+                            Next
+                        End If
+                    End Sub)
+        End Sub
+
+        ''' <summary>Runs an action that may move the focus or selection (as the DataGridView's input does), then reports what changed.</summary>
+        Private Sub AsInput(action As Action)
             _inInput += 1
             Try
                 action()
-                If row >= 0 AndAlso row < RowCount AndAlso ColumnCount > 0 Then
-                    If CurrentCellAddress.Y <> row Then CurrentCell = Rows(row).Cells(Math.Max(0, CurrentCellAddress.X))
-                    ClearSelection()
-                    For Each r As Integer In selection
-                        If r < RowCount Then Rows(r).Selected = True
-                    Next
-                End If
             Finally
                 _inInput -= 1
             End Try
@@ -524,13 +517,7 @@ Namespace DevExpress.XtraGrid
                 Focus()
                 Return
             End If
-            _inInput += 1
-            Try
-                MyBase.OnMouseDown(e)
-            Finally
-                _inInput -= 1
-            End Try
-            NotifyChanges()
+            AsInput(Sub() MyBase.OnMouseDown(e))
         End Sub
 
         Protected Overrides Sub OnMouseMove(e As MouseEventArgs)
@@ -539,13 +526,7 @@ Namespace DevExpress.XtraGrid
             ' After a drag started by the view's handler the button is up and the press is over.
             If Control.MouseButtons = MouseButtons.None Then _pendingRow = -1
             If args.Handled OrElse _pendingRow >= 0 Then Return
-            _inInput += 1
-            Try
-                MyBase.OnMouseMove(e)
-            Finally
-                _inInput -= 1
-            End Try
-            NotifyChanges()
+            AsInput(Sub() MyBase.OnMouseMove(e))
         End Sub
 
         Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
@@ -554,13 +535,7 @@ Namespace DevExpress.XtraGrid
                 _pendingRow = -1
                 FocusCell(row, _pendingColumn)
             End If
-            _inInput += 1
-            Try
-                MyBase.OnMouseUp(e)
-            Finally
-                _inInput -= 1
-            End Try
-            NotifyChanges()
+            AsInput(Sub() MyBase.OnMouseUp(e))
             Dim hit As HitTestInfo = HitTest(e.X, e.Y)
             If e.Button = MouseButtons.Left AndAlso _clickOnFocusedCell AndAlso hit.Type = DataGridViewHitTestType.Cell AndAlso
                 hit.RowIndex = CurrentCellAddress.Y AndAlso hit.ColumnIndex = CurrentCellAddress.X Then
@@ -579,13 +554,7 @@ Namespace DevExpress.XtraGrid
                 e.Handled = True
                 Return
             End If
-            _inInput += 1
-            Try
-                MyBase.OnKeyDown(e)
-            Finally
-                _inInput -= 1
-            End Try
-            NotifyChanges()
+            AsInput(Sub() MyBase.OnKeyDown(e))
         End Sub
 
         Protected Overrides Function ProcessDialogKey(keyData As Keys) As Boolean
@@ -601,13 +570,9 @@ Namespace DevExpress.XtraGrid
                 End Select
                 Return False
             End If
-            _inInput += 1
-            Try
-                Return MyBase.ProcessDialogKey(keyData)
-            Finally
-                _inInput -= 1
-                NotifyChanges()
-            End Try
+            Dim handled As Boolean
+            AsInput(Sub() handled = MyBase.ProcessDialogKey(keyData))
+            Return handled
         End Function
 
         Protected Overrides Function ProcessKeyPreview(ByRef m As Message) As Boolean

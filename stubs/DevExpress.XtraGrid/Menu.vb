@@ -4,12 +4,8 @@ Imports DevExpress.Utils.Menu
 
 Namespace DevExpress.XtraGrid.Menu
 
-    Public Class GridViewMenu
-        Inherits DXPopupMenu
-    End Class
-
     Public Class GridViewColumnMenu
-        Inherits GridViewMenu
+        Inherits DXPopupMenu
     End Class
 
 End Namespace

@@ -17,8 +17,6 @@ Namespace DevExpress.XtraGrid.Views.Base
 
     Public Enum ShowButtonModeEnum
         [Default] = 0
-        ShowAlways = 1
-        ShowForFocusedCell = 2
         ShowForFocusedRow = 3
         ShowOnlyInEditor = 4
     End Enum
@@ -72,11 +70,9 @@ Namespace DevExpress.XtraGrid.Views.Base
         Inherits EventArgs
 
         Public Sub New(prevFocusedRowHandle As Integer, focusedRowHandle As Integer)
-            Me.PrevFocusedRowHandle = prevFocusedRowHandle
             Me.FocusedRowHandle = focusedRowHandle
         End Sub
 
-        Public ReadOnly Property PrevFocusedRowHandle As Integer
         Public ReadOnly Property FocusedRowHandle As Integer
     End Class
 
@@ -118,7 +114,6 @@ Namespace DevExpress.XtraGrid.Views.Grid.ViewInfo
     Public Enum GridHitTest
         None = 0
         EmptyRow = 1
-        Row = 2
         RowCell = 3
         RowIndicator = 4
         Column = 5
@@ -128,17 +123,10 @@ Namespace DevExpress.XtraGrid.Views.Grid.ViewInfo
         Public Property HitPoint As Point
         Public Property HitTest As GridHitTest
         Public Property RowHandle As Integer = GridControl.InvalidRowHandle
-        Public Property Column As GridColumn
 
         Public ReadOnly Property InRow As Boolean
             Get
-                Return HitTest = GridHitTest.Row OrElse HitTest = GridHitTest.RowCell OrElse HitTest = GridHitTest.RowIndicator
-            End Get
-        End Property
-
-        Public ReadOnly Property InRowCell As Boolean
-            Get
-                Return HitTest = GridHitTest.RowCell
+                Return HitTest = GridHitTest.RowCell OrElse HitTest = GridHitTest.RowIndicator
             End Get
         End Property
     End Class
@@ -150,19 +138,18 @@ Namespace DevExpress.XtraGrid.Views.Grid
     Public Enum GridMenuType
         User = 0
         Column = 1
-        Row = 2
     End Enum
 
     Public Class PopupMenuShowingEventArgs
         Inherits EventArgs
 
-        Public Sub New(menuType As GridMenuType, menu As GridViewMenu)
+        Public Sub New(menuType As GridMenuType, menu As GridViewColumnMenu)
             Me.MenuType = menuType
             Me.Menu = menu
         End Sub
 
         Public ReadOnly Property MenuType As GridMenuType
-        Public Property Menu As GridViewMenu
+        Public ReadOnly Property Menu As GridViewColumnMenu
     End Class
 
     Public Class GridViewAppearances
@@ -344,10 +331,6 @@ Namespace DevExpress.XtraGrid.Views.Grid
             End If
         End Sub
 
-        Public Sub ClearSelection()
-            If GridControl IsNot Nothing Then GridControl.ClearSelection()
-        End Sub
-
 #End Region
 
         Public Function CalcHitInfo(pt As Point) As GridHitInfo
@@ -359,13 +342,11 @@ Namespace DevExpress.XtraGrid.Views.Grid
                 Case DataGridViewHitTestType.Cell
                     info.HitTest = GridHitTest.RowCell
                     info.RowHandle = hit.RowIndex
-                    info.Column = g.ColumnOf(hit.ColumnIndex)
                 Case DataGridViewHitTestType.RowHeader
                     info.HitTest = GridHitTest.RowIndicator
                     info.RowHandle = hit.RowIndex
                 Case DataGridViewHitTestType.ColumnHeader
                     info.HitTest = GridHitTest.Column
-                    info.Column = g.ColumnOf(hit.ColumnIndex)
                 Case DataGridViewHitTestType.None
                     If g.ClientRectangle.Contains(pt) Then info.HitTest = GridHitTest.EmptyRow
             End Select
@@ -429,13 +410,10 @@ Namespace DevExpress.XtraGrid.Views.Grid
 
         ''' <summary>Raises PopupMenuShowing for a right click (the menus hold no commands here, so none shows).</summary>
         Friend Sub ShowMenu(pt As Point)
-            Dim info As GridHitInfo = CalcHitInfo(pt)
             Dim e As PopupMenuShowingEventArgs
-            If info.HitTest = GridHitTest.Column Then
+            If CalcHitInfo(pt).HitTest = GridHitTest.Column Then
                 If Not OptionsMenu.EnableColumnMenu Then Return
                 e = New PopupMenuShowingEventArgs(GridMenuType.Column, New GridViewColumnMenu())
-            ElseIf info.InRow Then
-                e = New PopupMenuShowingEventArgs(GridMenuType.Row, Nothing)
             Else
                 e = New PopupMenuShowingEventArgs(GridMenuType.User, Nothing)
             End If
@@ -516,7 +494,7 @@ Namespace DevExpress.XtraGrid.Views.BandedGrid
         End Sub
     End Class
 
-    Public Class BandedGridView
+    Public Class AdvBandedGridView
         Inherits DevExpress.XtraGrid.Views.Grid.GridView
 
         Public ReadOnly Property Bands As New GridBandCollection
@@ -533,10 +511,6 @@ Namespace DevExpress.XtraGrid.Views.BandedGrid
             Next
             Return result
         End Function
-    End Class
-
-    Public Class AdvBandedGridView
-        Inherits BandedGridView
     End Class
 
 End Namespace
