@@ -4,27 +4,17 @@ Namespace DevExpress.Spreadsheet
 
     Public Enum ConditionalFormattingTextCondition
         Contains
-        NotContains
-        BeginsWith
-        EndsWith
     End Enum
 
     Public Enum ConditionalFormattingValueType
         Number
-        Percent
-        Formula
-        Percentile
-        MinMax
-        Auto
     End Enum
 
     Public Class ConditionalFormattingValue
-        Friend Sub New(valueType As ConditionalFormattingValueType, value As String)
-            Me.ValueType = valueType
+        Friend Sub New(value As String)
             Me.Value = value
         End Sub
 
-        Public ReadOnly Property ValueType As ConditionalFormattingValueType
         Public ReadOnly Property Value As String
     End Class
 
@@ -44,17 +34,15 @@ Namespace DevExpress.Spreadsheet
         Public ReadOnly Property Fill As New Fill
     End Class
 
-    ''' <summary>Formats the cells whose text meets the condition, such as containing "PASS".</summary>
+    ''' <summary>Formats the cells whose text contains the text, such as "PASS".</summary>
     Public Class TextConditionalFormatting
         Inherits ConditionalFormatting
 
-        Friend Sub New(range As Range, condition As ConditionalFormattingTextCondition, text As String)
+        Friend Sub New(range As Range, text As String)
             MyBase.New(range)
-            Me.Condition = condition
             Me.Text = text
         End Sub
 
-        Public ReadOnly Property Condition As ConditionalFormattingTextCondition
         Public ReadOnly Property Text As String
         Public ReadOnly Property Formatting As New Formatting
     End Class
@@ -83,11 +71,11 @@ Namespace DevExpress.Spreadsheet
         Inherits List(Of ConditionalFormatting)
 
         Public Function CreateValue(valueType As ConditionalFormattingValueType, value As String) As ConditionalFormattingValue
-            Return New ConditionalFormattingValue(valueType, value)
+            Return New ConditionalFormattingValue(value)
         End Function
 
         Public Function AddTextConditionalFormatting(range As Range, condition As ConditionalFormattingTextCondition, text As String) As TextConditionalFormatting
-            Dim f As New TextConditionalFormatting(range, condition, text)
+            Dim f As New TextConditionalFormatting(range, text)
             Add(f)
             Return f
         End Function

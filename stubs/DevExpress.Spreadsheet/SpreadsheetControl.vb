@@ -71,7 +71,6 @@ Namespace DevExpress.XtraSpreadsheet
                         Return False
                 End Select
                 Document = wb
-                Invalidate()
                 Return True
             Catch ex As Exception
                 Dim e As New SpreadsheetUnhandledExceptionEventArgs(ex)
@@ -196,9 +195,8 @@ Namespace DevExpress.XtraSpreadsheet
             Dim used As List(Of Cell) = ws.UsedCells().ToList()
 
             ' Room to scroll to the last used row and column.
-            Dim lastColumn As Integer = used.Select(Function(c) c.LeftColumnIndex).DefaultIfEmpty(0).Max()
-            Dim width As Integer = HeaderWidth + Enumerable.Range(0, lastColumn + 2).Sum(Function(i) ws.Columns(i).Width)
-            Dim height As Integer = (used.Select(Function(c) c.TopRowIndex).DefaultIfEmpty(0).Max() + 3) * RowHeight
+            Dim width As Integer = HeaderWidth + Enumerable.Range(0, Math.Max(0, ws.Columns.LastUsedIndex) + 2).Sum(Function(i) ws.Columns(i).Width)
+            Dim height As Integer = (Math.Max(0, ws.Rows.LastUsedIndex) + 3) * RowHeight
             If sheetArea.AutoScrollMinSize <> New Size(width, height) Then
                 sheetArea.AutoScrollMinSize = New Size(width, height)
                 sheetArea.Invalidate()
@@ -274,10 +272,10 @@ Namespace DevExpress.XtraSpreadsheet
             Dim sf As New StringFormat With {.LineAlignment = StringAlignment.Center, .Trimming = StringTrimming.EllipsisCharacter, .FormatFlags = StringFormatFlags.NoWrap}
             If align = SpreadsheetHorizontalAlignment.Center Then
                 sf.Alignment = StringAlignment.Center
-            ElseIf align = SpreadsheetHorizontalAlignment.Right OrElse (align = SpreadsheetHorizontalAlignment.General AndAlso (v.IsNumeric OrElse v.IsDateTime)) Then
+            ElseIf v.IsNumeric OrElse v.IsDateTime Then
                 sf.Alignment = StringAlignment.Far
             End If
-            g.DrawString(text, If(style IsNot Nothing AndAlso style.Name <> BuiltInStyleId.Normal.ToString(), bold, Font), Brushes.Black, r, sf)
+            g.DrawString(text, If(style IsNot Nothing, bold, Font), Brushes.Black, r, sf)
         End Sub
 
         Private Shared Function InRange(range As Range, c As Cell) As Boolean

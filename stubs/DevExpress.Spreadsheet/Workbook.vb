@@ -16,24 +16,13 @@ Namespace DevExpress.Spreadsheet
     End Enum
 
     Public Enum BuiltInStyleId
-        Normal
-        Title
-        Heading1
-        Heading2
-        Heading3
         Heading4
         Total
     End Enum
 
     Public Enum SpreadsheetHorizontalAlignment
         General
-        Left
         Center
-        Right
-        Fill
-        Justify
-        CenterContinuous
-        Distributed
     End Enum
 
     Public Enum WorksheetProtectionPermissions
@@ -65,12 +54,6 @@ Namespace DevExpress.Spreadsheet
         Public ReadOnly Property IsEmpty As Boolean
             Get
                 Return Type = CellValueType.None
-            End Get
-        End Property
-
-        Public ReadOnly Property IsText As Boolean
-            Get
-                Return Type = CellValueType.Text
             End Get
         End Property
 
@@ -368,7 +351,6 @@ Namespace DevExpress.Spreadsheet
             MyBase.New(sheet, index, 0, index, 1048575)
         End Sub
 
-        Public Property Style As Style
         Public Property NumberFormat As String = ""
         Public ReadOnly Property Alignment As New Alignment
         ''' <summary>In pixels.</summary>

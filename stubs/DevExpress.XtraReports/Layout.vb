@@ -74,7 +74,7 @@ Namespace DevExpress.XtraPrinting
             Select Case Sizing
                 Case ImageSizeMode.StretchImage
                     Return Bounds
-                Case ImageSizeMode.Normal, ImageSizeMode.AutoSize
+                Case ImageSizeMode.Normal
                     Return New RectangleF(Bounds.Location, natural)
             End Select
             Dim k As Single = Math.Min(Bounds.Width / natural.Width, Bounds.Height / natural.Height)

@@ -11,7 +11,6 @@ Imports DevExpress.XtraPrinting.Preview
 Namespace DevExpress.XtraReports.UI
 
     Public Enum XRColumnSortOrder
-        None
         Ascending
         Descending
     End Enum
@@ -19,22 +18,17 @@ Namespace DevExpress.XtraReports.UI
     Public Enum PageBreak
         None
         BeforeBand
-        AfterBand
         BeforeBandExceptFirstEntry
-        AfterBandExceptLastEntry
     End Enum
 
     Public Enum MultiColumnMode
         None
         UseColumnCount
-        UseColumnWidth
     End Enum
 
     Public Enum SnappingMode
         None
-        SnapLines
         SnapToGrid
-        SnapToGridAndSnapLines
     End Enum
 
     ''' <summary>A field to group or sort the rows by, such as "Patient.LastName".</summary>
@@ -48,14 +42,10 @@ Namespace DevExpress.XtraReports.UI
         Public ReadOnly Property SortOrder As XRColumnSortOrder
     End Class
 
-    Public Class GroupFieldCollection
-        Inherits List(Of GroupField)
-    End Class
-
     Public Class MultiColumn
         Public Property ColumnCount As Integer = 1
         Public Property ColumnSpacing As Single
-        Public Property Layout As ColumnLayout = ColumnLayout.DownThenAcross
+        Public Property Layout As ColumnLayout
         Public Property Mode As MultiColumnMode = MultiColumnMode.None
     End Class
 
@@ -92,14 +82,14 @@ Namespace DevExpress.XtraReports.UI
         Inherits Band
 
         Public Property KeepTogetherWithDetailReports As Boolean
-        Public ReadOnly Property SortFields As New GroupFieldCollection
+        Public ReadOnly Property SortFields As New List(Of GroupField)
         Public ReadOnly Property MultiColumn As New MultiColumn
     End Class
 
     Public Class GroupHeaderBand
         Inherits Band
 
-        Public ReadOnly Property GroupFields As New GroupFieldCollection
+        Public ReadOnly Property GroupFields As New List(Of GroupField)
         Public Property RepeatEveryPage As Boolean
     End Class
 
@@ -170,7 +160,7 @@ Namespace DevExpress.XtraReports.UI
             Dim detail = Bands.OfType(Of DetailBand)().FirstOrDefault()
             Dim groupFields = headers.SelectMany(Function(h) h.GroupFields).ToList()
             Dim ordered = rows.OrderBy(Function(r) 0)
-            For Each f In groupFields.Concat(If(detail Is Nothing, New GroupFieldCollection, detail.SortFields))
+            For Each f In groupFields.Concat(If(detail Is Nothing, New List(Of GroupField), detail.SortFields))
                 Dim name As String = f.FieldName
                 If f.SortOrder = XRColumnSortOrder.Ascending Then ordered = ordered.ThenBy(Function(r) Global.DevExpress.XtraCharts.Series.GetMemberValue(r, name), Comparer(Of Object).Default)
                 If f.SortOrder = XRColumnSortOrder.Descending Then ordered = ordered.ThenByDescending(Function(r) Global.DevExpress.XtraCharts.Series.GetMemberValue(r, name), Comparer(Of Object).Default)
@@ -246,8 +236,6 @@ Namespace DevExpress.XtraReports.UI
 
     Public Class DefaultPrinterSettingsUsing
         Public Property UseMargins As Boolean = True
-        Public Property UsePaperKind As Boolean = True
-        Public Property UseLandscape As Boolean = True
     End Class
 
     Public Class XtraReport
@@ -256,10 +244,10 @@ Namespace DevExpress.XtraReports.UI
 
         Public ReadOnly Property CrossBandControls As New List(Of XRCrossBandControl)
         Public ReadOnly Property StyleSheet As New List(Of XRControlStyle)
-        Public Property ScriptLanguage As ScriptLanguage = ScriptLanguage.CSharp
+        Public Property ScriptLanguage As ScriptLanguage
         Public Property ShowPrintStatusDialog As Boolean = True
         Public Property ShowPrintMarginsWarning As Boolean = True
-        Public Property SnappingMode As SnappingMode = SnappingMode.SnapLines
+        Public Property SnappingMode As SnappingMode
         Public Property Version As String = ""
         Public Property PaperKind As PaperKind = PaperKind.Letter
         ''' <summary>Report units an inch: 100 (hundredths of an inch) or 254 (tenths of a millimetre).</summary>
@@ -272,11 +260,7 @@ Namespace DevExpress.XtraReports.UI
         Public ReadOnly Property DefaultPrinterSettingsUsing As New DefaultPrinterSettingsUsing
 
         ''' <summary>Prints the page header and footer once and the bands over the data source into the printing system's document.</summary>
-        Public Sub CreateDocument()
-            CreateDocument(False)
-        End Sub
-
-        Public Sub CreateDocument(buildPagesInBackground As Boolean)
+        Public Sub CreateDocument(Optional buildPagesInBackground As Boolean = False)
             Dim doc As Document = PrintingSystem.Document
             doc.Dpi = Dpi
             doc.Blocks.Clear()
@@ -323,12 +307,8 @@ Namespace DevExpress.XtraReports.UI
             End Get
         End Property
 
-        ''' <summary>Sends the document's pages to the default printer.</summary>
-        Public Sub Print()
-            report.PrintingSystem.Print(Nothing)
-        End Sub
-
-        Public Sub Print(printerName As String)
+        ''' <summary>Sends the document's pages to the named printer, or to the default printer.</summary>
+        Public Sub Print(Optional printerName As String = Nothing)
             report.PrintingSystem.Print(printerName)
         End Sub
     End Class

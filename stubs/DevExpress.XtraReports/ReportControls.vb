@@ -11,9 +11,7 @@ Imports DevExpress.XtraPrinting
 Namespace DevExpress.XtraReports
 
     Public Enum ScriptLanguage
-        CSharp
         VisualBasic
-        JScript
     End Enum
 
 End Namespace
@@ -25,33 +23,20 @@ End Namespace
 Namespace DevExpress.XtraReports.UI
 
     Public Enum VerticalAnchorStyles
-        None
-        Top
-        Bottom
         Both
     End Enum
 
     ''' <summary>Binds a control's property (Text) to a data member of the current row, with an optional format such as "{0:d}".</summary>
     Public Class XRBinding
-        Public Sub New(propertyName As String, dataSource As Object, dataMember As String)
-            Me.New(propertyName, dataSource, dataMember, "")
-        End Sub
-
-        Public Sub New(propertyName As String, dataSource As Object, dataMember As String, formatString As String)
+        Public Sub New(propertyName As String, dataSource As Object, dataMember As String, Optional formatString As String = "")
             Me.PropertyName = propertyName
-            Me.DataSource = dataSource
             Me.DataMember = dataMember
             Me.FormatString = formatString
         End Sub
 
         Public ReadOnly Property PropertyName As String
-        Public ReadOnly Property DataSource As Object
         Public ReadOnly Property DataMember As String
         Public ReadOnly Property FormatString As String
-    End Class
-
-    Public Class XRBindingCollection
-        Inherits List(Of XRBinding)
     End Class
 
     Public Class StylePriority
@@ -113,7 +98,7 @@ Namespace DevExpress.XtraReports.UI
         Public Property Font As Font
         Public Property ForeColor As Color = Color.Empty
         Public ReadOnly Property StylePriority As New StylePriority
-        Public ReadOnly Property DataBindings As New XRBindingCollection
+        Public ReadOnly Property DataBindings As New List(Of XRBinding)
         Public ReadOnly Property Controls As XRControlCollection
         Public Property Parent As XRControl
 
@@ -222,7 +207,7 @@ Namespace DevExpress.XtraReports.UI
         Inherits XRControl
 
         Public Property FillColor As Color = Color.Empty
-        Public Property Shape As DevExpress.XtraPrinting.Shape.ShapeBase
+        Public Property Shape As DevExpress.XtraPrinting.Shape.ShapeRectangle
 
         Friend Overrides Sub AddItems(row As Object, bounds As RectangleF, band As PrintedBand)
             band.Add(New PageItem With {.Bounds = bounds, .FillColor = FillColor, .Borders = Borders}, False)

@@ -15,8 +15,6 @@ Namespace FTD2XX_NET
             FT_OK = 0
             FT_INVALID_HANDLE = 1
             FT_DEVICE_NOT_FOUND = 2
-            FT_DEVICE_NOT_OPENED = 3
-            FT_IO_ERROR = 4
         End Enum
 
         Public Class FT_DEVICE_INFO_NODE

@@ -16,7 +16,6 @@ Imports Mono.Unix.Native
 ' with function &HF. Type "quit", press Ctrl+C or kill it to stop it.
 Module Program
 
-    Public Const REGISTRY_FOLDER As String = "/tmp/ftdi-sim"
     Const DSP_FIRMWARE_VERSION As Integer = 10606
     Const DISPLAY_HARDWARE_VERSION As Byte = 16
     Const DISPLAY_FIRMWARE_VERSION As Integer = 3303
@@ -55,8 +54,8 @@ Module Program
             n += 1
         Loop
         Dim serial As String = ExpressDB.Utility.FTDI_DEVICE_SERIAL_PREFIX & Path.GetFileName(portName).Replace("ttyUSB", "").PadLeft(5, "0"c)
-        Directory.CreateDirectory(REGISTRY_FOLDER)
-        registration = Path.Combine(REGISTRY_FOLDER, Path.GetFileName(portName) & ".txt")
+        Directory.CreateDirectory(FTD2XX_NET.FTDI.REGISTRY_FOLDER)
+        registration = Path.Combine(FTD2XX_NET.FTDI.REGISTRY_FOLDER, Path.GetFileName(portName) & ".txt")
         File.WriteAllLines(registration, {
             "port=" & portName,
             "description=" & ExpressDB.Utility.FTDI_DEVICE_DESCRIPTION1,
