@@ -10,15 +10,10 @@ Namespace DevExpress.XtraBars
     Public Enum BarItemVisibility
         Always = 0
         Never = 1
-        OnlyInCustomizing = 2
-        OnlyInRuntime = 3
     End Enum
 
     Public Enum BarButtonStyle
-        [Default] = 0
-        DropDown = 1
         Check = 2
-        CheckDropDown = 3
     End Enum
 
     Public Class ItemClickEventArgs
@@ -26,25 +21,15 @@ Namespace DevExpress.XtraBars
 
         Public Sub New(item As BarItem, link As BarItemLink)
             Me.Item = item
-            Me.Link = link
         End Sub
 
         Public ReadOnly Property Item As BarItem
-        Public ReadOnly Property Link As BarItemLink
     End Class
 
     Public Delegate Sub ItemClickEventHandler(sender As Object, e As ItemClickEventArgs)
 
     Public Class ItemCancelEventArgs
         Inherits CancelEventArgs
-
-        Public Sub New(item As BarItem, link As BarItemLink)
-            Me.Item = item
-            Me.Link = link
-        End Sub
-
-        Public ReadOnly Property Item As BarItem
-        Public ReadOnly Property Link As BarItemLink
     End Class
 
     Public Delegate Sub ItemCancelEventHandler(sender As Object, e As ItemCancelEventArgs)
@@ -139,22 +124,18 @@ Namespace DevExpress.XtraBars
         End Sub
 
         ''' <summary>Raises ItemClick as a click on the item does.</summary>
-        Public Sub PerformClick()
-            PerformClick(Nothing)
+        Public Overridable Sub PerformClick()
+            OnItemClick()
         End Sub
 
-        Friend Overridable Sub PerformClick(link As BarItemLink)
-            OnItemClick(link)
-        End Sub
-
-        Protected Sub OnItemClick(link As BarItemLink)
-            RaiseEvent ItemClick(Me, New ItemClickEventArgs(Me, link))
+        Protected Sub OnItemClick()
+            RaiseEvent ItemClick(Me, New ItemClickEventArgs(Me, Nothing))
         End Sub
 
         ''' <summary>Makes the control that shows this item in a ribbon group.</summary>
-        Friend Overridable Function CreateControl(link As BarItemLink) As Control
+        Friend Overridable Function CreateControl() As Control
             Dim b As New Button With {.AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink}
-            AddHandler b.Click, Sub() PerformClick(link)
+            AddHandler b.Click, Sub() PerformClick()
             Return b
         End Function
 
@@ -192,17 +173,17 @@ Namespace DevExpress.XtraBars
             End Set
         End Property
 
-        Friend Overrides Sub PerformClick(link As BarItemLink)
-            If ButtonStyle = BarButtonStyle.Check OrElse ButtonStyle = BarButtonStyle.CheckDropDown Then
+        Public Overrides Sub PerformClick()
+            If ButtonStyle = BarButtonStyle.Check Then
                 If GroupIndex <> 0 Then Down = True Else Down = Not Down
             End If
-            OnItemClick(link)
+            OnItemClick()
         End Sub
 
-        Friend Overrides Function CreateControl(link As BarItemLink) As Control
-            If ButtonStyle <> BarButtonStyle.Check AndAlso ButtonStyle <> BarButtonStyle.CheckDropDown Then Return MyBase.CreateControl(link)
+        Friend Overrides Function CreateControl() As Control
+            If ButtonStyle <> BarButtonStyle.Check Then Return MyBase.CreateControl()
             Dim c As New CheckBox With {.Appearance = Appearance.Button, .AutoCheck = False, .AutoSize = True}
-            AddHandler c.Click, Sub() PerformClick(link)
+            AddHandler c.Click, Sub() PerformClick()
             Return c
         End Function
 
@@ -230,14 +211,14 @@ Namespace DevExpress.XtraBars
             End Set
         End Property
 
-        Friend Overrides Sub PerformClick(link As BarItemLink)
+        Public Overrides Sub PerformClick()
             Checked = Not Checked
-            OnItemClick(link)
+            OnItemClick()
         End Sub
 
-        Friend Overrides Function CreateControl(link As BarItemLink) As Control
+        Friend Overrides Function CreateControl() As Control
             Dim c As New CheckBox With {.AutoCheck = False, .AutoSize = True}
-            AddHandler c.Click, Sub() PerformClick(link)
+            AddHandler c.Click, Sub() PerformClick()
             Return c
         End Function
 
@@ -251,7 +232,7 @@ Namespace DevExpress.XtraBars
     Public Class BarStaticItem
         Inherits BarItem
 
-        Friend Overrides Function CreateControl(link As BarItemLink) As Control
+        Friend Overrides Function CreateControl() As Control
             Return New Label With {.AutoSize = True}
         End Function
     End Class
@@ -288,7 +269,7 @@ Namespace DevExpress.XtraBars
             End Set
         End Property
 
-        Friend Overrides Function CreateControl(link As BarItemLink) As Control
+        Friend Overrides Function CreateControl() As Control
             _editors.RemoveAll(Function(ed) ed.IsDisposed)
             Dim panel As New FlowLayoutPanel With {.AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink, .WrapContents = False, .Margin = New Padding(0)}
             Dim caption As New Label With {.AutoSize = True, .Anchor = AnchorStyles.Left, .Margin = New Padding(3, 6, 3, 0)}
@@ -298,9 +279,7 @@ Namespace DevExpress.XtraBars
                 ed.Width = EditWidth
                 ed.EditValue = _editValue
                 AddHandler ed.EditValueChanged, Sub() EditValue = ed.EditValue
-                AddHandler ed.Enter, Sub()
-                                         RaiseEvent ShowingEditor(Me, New ItemCancelEventArgs(Me, link))
-                                     End Sub
+                AddHandler ed.Enter, Sub() RaiseEvent ShowingEditor(Me, New ItemCancelEventArgs)
                 _editors.Add(ed)
                 panel.Controls.Add(ed)
             End If
@@ -314,13 +293,11 @@ Namespace DevExpress.XtraBars
 
     ''' <summary>A link of an item in a ribbon group or bar.</summary>
     Public Class BarItemLink
-        Friend Sub New(item As BarItem, beginGroup As Boolean)
+        Friend Sub New(item As BarItem)
             Me.Item = item
-            Me.BeginGroup = beginGroup
         End Sub
 
         Public ReadOnly Property Item As BarItem
-        Public Property BeginGroup As Boolean
         ''' <summary>The control that shows the link, once the ribbon has made it.</summary>
         Friend Property Control As Control
     End Class
@@ -335,7 +312,7 @@ Namespace DevExpress.XtraBars
         End Function
 
         Public Overloads Function Add(item As BarItem, beginGroup As Boolean) As BarItemLink
-            Dim link As New BarItemLink(item, beginGroup)
+            Dim link As New BarItemLink(item)
             MyBase.Add(link)
             RaiseEvent Changed(Me, EventArgs.Empty)
             Return link
@@ -362,20 +339,13 @@ Namespace DevExpress.XtraBars
     ''' <summary>Lets a form take the look of its bars; nothing to do here.</summary>
     Public Class FormAssistant
         Inherits Component
-
-        Public Sub New()
-        End Sub
-
-        Public Sub New(container As IContainer)
-            container.Add(Me)
-        End Sub
     End Class
 
     ''' <summary>A gallery item (the skin gallery); shown as its caption.</summary>
     Public Class RibbonGalleryBarItem
         Inherits BarItem
 
-        Friend Overrides Function CreateControl(link As BarItemLink) As Control
+        Friend Overrides Function CreateControl() As Control
             Return New Label With {.AutoSize = True}
         End Function
     End Class
@@ -387,13 +357,6 @@ Namespace DevExpress.XtraBars.Commands
     ''' <summary>The drop-down of a gallery command item.</summary>
     Public Class CommandBarGalleryDropDown
         Inherits Component
-
-        Public Sub New()
-        End Sub
-
-        Public Sub New(container As IContainer)
-            container.Add(Me)
-        End Sub
     End Class
 
 End Namespace
@@ -414,26 +377,16 @@ End Namespace
 Namespace DevExpress.XtraBars.Alerter
 
     Public Enum AlertFormLocation
-        TopLeft = 0
         TopRight = 1
-        BottomLeft = 2
-        BottomRight = 3
     End Enum
 
-    ''' <summary>Shows a small window with a caption and text at a corner of the screen for a few seconds.</summary>
+    ''' <summary>Shows a small window with a caption and text at the top right of the screen for a few seconds.</summary>
     Public Class AlertControl
         Inherits Component
 
-        Public Sub New()
-        End Sub
-
-        Public Sub New(container As IContainer)
-            container.Add(Me)
-        End Sub
-
         Private Const ShowMilliseconds As Integer = 7000
 
-        Public Property FormLocation As AlertFormLocation = AlertFormLocation.BottomRight
+        Public Property FormLocation As AlertFormLocation
         Public Property AllowHotTrack As Boolean = True
 
         Public Sub Show(owner As Form, caption As String, text As String)
@@ -446,9 +399,7 @@ Namespace DevExpress.XtraBars.Alerter
                 .Size = New Size(320, 120)}
             f.Controls.Add(New Label With {.Text = text, .Dock = DockStyle.Fill, .Padding = New Padding(8)})
             Dim area As Rectangle = Screen.PrimaryScreen.WorkingArea
-            Dim x As Integer = If(FormLocation = AlertFormLocation.TopLeft OrElse FormLocation = AlertFormLocation.BottomLeft, area.Left + 8, area.Right - f.Width - 8)
-            Dim y As Integer = If(FormLocation = AlertFormLocation.TopLeft OrElse FormLocation = AlertFormLocation.TopRight, area.Top + 8, area.Bottom - f.Height - 8)
-            f.Location = New Point(x, y)
+            f.Location = New Point(area.Right - f.Width - 8, area.Top + 8)
             Dim t As New Timer With {.Interval = ShowMilliseconds}
             AddHandler t.Tick, Sub()
                                    t.Stop()

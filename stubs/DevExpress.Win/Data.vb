@@ -3,9 +3,7 @@
 Namespace DevExpress.Data
 
     Public Enum ColumnSortOrder
-        None = 0
         Ascending = 1
-        Descending = 2
     End Enum
 
     ''' <summary>Arguments of a view's SelectionChanged.</summary>

@@ -16,8 +16,8 @@ Namespace DevExpress.XtraEditors
 
     ''' <summary>
     ''' Base of the editors: a Control holding one Windows Forms control, with an EditValue that raises
-    ''' EditValueChanging (user changes only; the handler may cancel or replace the value) and
-    ''' EditValueChanged (every change), on the editor and on its Properties.
+    ''' EditValueChanging on its Properties (user changes only; the handler may cancel or replace the value)
+    ''' and EditValueChanged (every change), on the editor and on its Properties.
     ''' </summary>
     Public Class BaseEdit
         Inherits Control
@@ -27,7 +27,6 @@ Namespace DevExpress.XtraEditors
         ''' <summary>True while the editor updates its inner control itself.</summary>
         Protected Updating As Boolean
 
-        Public Event EditValueChanging As ChangingEventHandler
         Public Event EditValueChanged As EventHandler
 
         Protected Sub New(properties As RepositoryItem)
@@ -107,7 +106,6 @@ Namespace DevExpress.XtraEditors
         Protected Sub UserChangedValue(newValue As Object)
             If Object.Equals(_editValue, newValue) Then Return
             Dim e As New ChangingEventArgs(_editValue, newValue)
-            RaiseEvent EditValueChanging(Me, e)
             _properties.RaiseEditValueChanging(Me, e)
             If e.Cancel Then
                 ShowValue()
@@ -521,10 +519,6 @@ Namespace DevExpress.XtraEditors
 
         Public Shared Property AllowHtmlText As Boolean
 
-        Public Shared Function Show(text As String) As DialogResult
-            Return MessageBox.Show(text)
-        End Function
-
         Public Shared Function Show(text As String, caption As String) As DialogResult
             Return MessageBox.Show(text, caption)
         End Function
@@ -537,16 +531,8 @@ Namespace DevExpress.XtraEditors
             Return MessageBox.Show(text, caption, buttons, icon)
         End Function
 
-        Public Shared Function Show(owner As IWin32Window, text As String) As DialogResult
-            Return MessageBox.Show(owner, text)
-        End Function
-
         Public Shared Function Show(owner As IWin32Window, text As String, caption As String) As DialogResult
             Return MessageBox.Show(owner, text, caption)
-        End Function
-
-        Public Shared Function Show(owner As IWin32Window, text As String, caption As String, buttons As MessageBoxButtons) As DialogResult
-            Return MessageBox.Show(owner, text, caption, buttons)
         End Function
 
         Public Shared Function Show(owner As IWin32Window, text As String, caption As String, buttons As MessageBoxButtons, icon As MessageBoxIcon) As DialogResult
@@ -555,17 +541,8 @@ Namespace DevExpress.XtraEditors
     End Class
 
     Public Enum NavigatorButtonType
-        First = 0
-        PrevPage = 1
-        Prev = 2
-        [Next] = 3
-        NextPage = 4
-        Last = 5
         Append = 6
         Remove = 7
-        Edit = 8
-        EndEdit = 9
-        CancelEdit = 10
     End Enum
 
     ''' <summary>A button of a DataNavigator.</summary>
@@ -611,7 +588,7 @@ Namespace DevExpress.XtraEditors
     End Class
 
     ''' <summary>
-    ''' Buttons that move through the rows of DataSource and append or remove rows, through the form's
+    ''' Buttons that append or remove rows of DataSource, through the form's
     ''' CurrencyManager for that source (the one a bound grid shares).
     ''' </summary>
     Public Class DataNavigator
@@ -619,7 +596,6 @@ Namespace DevExpress.XtraEditors
 
         Private ReadOnly _panel As New FlowLayoutPanel With {.WrapContents = False}
         Private ReadOnly _tips As New ToolTip
-        Private _dataSource As Object
 
         Public Sub New()
             Controls.Add(_panel)
@@ -648,21 +624,12 @@ Namespace DevExpress.XtraEditors
         Public Property StyleController As IStyleController
 
         Public Property DataSource As Object
-            Get
-                Return _dataSource
-            End Get
-            Set(value As Object)
-                _dataSource = value
-            End Set
-        End Property
-
-        Private Shared ReadOnly Glyphs As String() = {"|<", "<<", "<", ">", ">>", ">|", "+", "-", "Edit", "OK", "Cancel"}
 
         Private Sub BuildButtons()
             _panel.Controls.Clear()
             For Each nb As NavigatorButton In Buttons.ButtonCollection
                 If Not nb.Visible Then Continue For
-                Dim b As New Button With {.Text = Glyphs(nb.ButtonType), .AutoSize = True, .Margin = New Padding(1)}
+                Dim b As New Button With {.Text = If(nb.ButtonType = NavigatorButtonType.Append, "+", "-"), .AutoSize = True, .Margin = New Padding(1)}
                 Dim kind As NavigatorButtonType = nb.ButtonType
                 AddHandler b.Click, Sub() DoAction(kind)
                 If Not String.IsNullOrEmpty(nb.Hint) Then _tips.SetToolTip(b, nb.Hint)
@@ -671,27 +638,20 @@ Namespace DevExpress.XtraEditors
         End Sub
 
         Private Function Manager() As CurrencyManager
-            If _dataSource Is Nothing OrElse FindForm() Is Nothing Then Return Nothing
-            Return TryCast(FindForm().BindingContext(_dataSource), CurrencyManager)
+            If DataSource Is Nothing OrElse FindForm() Is Nothing Then Return Nothing
+            Return TryCast(FindForm().BindingContext(DataSource), CurrencyManager)
         End Function
 
         ''' <summary>Does what a button of the given type does.</summary>
         Private Sub DoAction(kind As NavigatorButtonType)
             Dim cm As CurrencyManager = Manager()
             If cm Is Nothing Then Return
-            Select Case kind
-                Case NavigatorButtonType.First : cm.Position = 0
-                Case NavigatorButtonType.Prev, NavigatorButtonType.PrevPage : cm.Position = Math.Max(0, cm.Position - 1)
-                Case NavigatorButtonType.Next, NavigatorButtonType.NextPage : cm.Position = Math.Min(cm.Count - 1, cm.Position + 1)
-                Case NavigatorButtonType.Last : cm.Position = cm.Count - 1
-                Case NavigatorButtonType.Append
-                    cm.AddNew()
-                    cm.EndCurrentEdit()
-                Case NavigatorButtonType.Remove
-                    If cm.Count > 0 AndAlso cm.Position >= 0 Then cm.RemoveAt(cm.Position)
-                Case NavigatorButtonType.EndEdit : cm.EndCurrentEdit()
-                Case NavigatorButtonType.CancelEdit : cm.CancelCurrentEdit()
-            End Select
+            If kind = NavigatorButtonType.Append Then
+                cm.AddNew()
+                cm.EndCurrentEdit()
+            ElseIf cm.Count > 0 AndAlso cm.Position >= 0 Then
+                cm.RemoveAt(cm.Position)
+            End If
         End Sub
     End Class
 
@@ -703,9 +663,6 @@ Namespace DevExpress.XtraEditors.DXErrorProvider
     Public Class DXErrorProvider
         Inherits ErrorProvider
         Implements ISupportInitialize
-
-        Public Sub New()
-        End Sub
 
         Public Sub New(container As IContainer)
             MyBase.New(container)

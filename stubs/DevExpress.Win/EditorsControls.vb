@@ -6,61 +6,28 @@ Namespace DevExpress.XtraEditors.Controls
 
     Public Enum ButtonPredefines
         Glyph = 0
-        Close = 1
-        Right = 2
-        Left = 3
-        Up = 4
-        Down = 5
-        Ellipsis = 6
-        Combo = 7
-        Delete = 8
-        OK = 9
-        Plus = 10
-        Minus = 11
-        Redo = 12
-        Undo = 13
-        SpinUp = 14
-        SpinDown = 15
-        SpinLeft = 16
-        SpinRight = 17
-        DropDown = 18
-        Clear = 19
-        Search = 20
     End Enum
 
     Public Enum TextEditStyles
         Standard = 0
-        DisableTextEditor = 1
         HideTextEditor = 2
     End Enum
 
     Public Enum EditValueChangedFiringMode
         [Default] = 0
-        Buffered = 1
     End Enum
 
     Public Enum BorderStyles
-        [Default] = 0
         NoBorder = 1
-        Simple = 2
-        Flat = 3
-        HotFlat = 4
-        UltraFlat = 5
-        Style3D = 6
-        Office2003 = 7
     End Enum
 
     ''' <summary>A button of a button edit (drop-down arrow, ellipsis and the like).</summary>
     Public Class EditorButton
         Public Sub New()
-            Me.New(ButtonPredefines.Ellipsis)
         End Sub
 
         Public Sub New(kind As ButtonPredefines)
-            Me.Kind = kind
         End Sub
-
-        Public Property Kind As ButtonPredefines
     End Class
 
     Public Class EditorButtonCollection
@@ -102,12 +69,10 @@ Namespace DevExpress.XtraEditors.Controls
         Public Sub New(description As String, value As Object, imageIndex As Integer)
             Me.Description = description
             Me.Value = value
-            Me.ImageIndex = imageIndex
         End Sub
 
         Public Property Description As String
         Public Property Value As Object
-        Public Property ImageIndex As Integer = -1
 
         Public Overrides Function ToString() As String
             Return If(Description, "")
@@ -130,18 +95,8 @@ Namespace DevExpress.XtraEditors.Controls
             RaiseEvent Changed(Me, EventArgs.Empty)
         End Sub
 
-        Protected Overrides Sub RemoveItem(index As Integer)
-            MyBase.RemoveItem(index)
-            RaiseEvent Changed(Me, EventArgs.Empty)
-        End Sub
-
         Protected Overrides Sub ClearItems()
             MyBase.ClearItems()
-            RaiseEvent Changed(Me, EventArgs.Empty)
-        End Sub
-
-        Protected Overrides Sub SetItem(index As Integer, item As Object)
-            MyBase.SetItem(index, item)
             RaiseEvent Changed(Me, EventArgs.Empty)
         End Sub
     End Class
@@ -150,18 +105,11 @@ Namespace DevExpress.XtraEditors.Controls
     Public Class ImageComboBoxItemCollection
         Inherits ComboBoxItemCollection
 
-        Default Public Shadows Property Item(index As Integer) As ImageComboBoxItem
+        Default Public Shadows ReadOnly Property Item(index As Integer) As ImageComboBoxItem
             Get
                 Return CType(MyBase.Item(index), ImageComboBoxItem)
             End Get
-            Set(value As ImageComboBoxItem)
-                MyBase.Item(index) = value
-            End Set
         End Property
-
-        Public Overloads Function Add(item As ImageComboBoxItem) As Integer
-            Return MyBase.Add(item)
-        End Function
 
         ''' <summary>The first item whose Value equals value, or Nothing.</summary>
         Public Function GetItem(value As Object) As ImageComboBoxItem
@@ -181,12 +129,6 @@ Namespace DevExpress.XtraEditors.Mask
     Public Enum MaskType
         None = 0
         DateTime = 1
-        DateTimeAdvancingCaret = 2
-        Numeric = 3
-        RegEx = 4
-        Regular = 5
-        Simple = 6
-        Custom = 7
     End Enum
 
     ''' <summary>An editor's input mask; EditMask also serves as its display format.</summary>

@@ -14,8 +14,6 @@ Namespace DevExpress.XtraLayout.Utils
     Public Enum LayoutVisibility
         Always = 0
         Never = 1
-        OnlyInCustomization = 2
-        OnlyInRuntime = 3
     End Enum
 
 End Namespace
@@ -23,7 +21,6 @@ End Namespace
 Namespace DevExpress.XtraLayout
 
     Public Enum SizeConstraintsType
-        [Default] = 0
         SupportHorzAlignment = 1
         Custom = 2
     End Enum
@@ -96,10 +93,10 @@ Namespace DevExpress.XtraLayout
             RaiseEvent Shown(Me, EventArgs.Empty)
         End Sub
 
-        ''' <summary>Shown at run time: not Never or OnlyInCustomization.</summary>
+        ''' <summary>Shown at run time: not Never.</summary>
         Friend ReadOnly Property IsShown As Boolean
             Get
-                Return _visibility = Utils.LayoutVisibility.Always OrElse _visibility = Utils.LayoutVisibility.OnlyInRuntime
+                Return _visibility = Utils.LayoutVisibility.Always
             End Get
         End Property
 

@@ -11,25 +11,15 @@ Namespace DevExpress.XtraBars.Ribbon
 
     Public Enum ShowPageHeadersMode
         [Default] = 0
-        Show = 1
-        ShowOnMultiplePages = 2
-        Hide = 3
     End Enum
 
     Public Enum RibbonQuickAccessToolbarLocation
-        [Default] = 0
-        Above = 1
-        Below = 2
         Hidden = 3
     End Enum
 
     <Flags>
     Public Enum RibbonItemStyles
-        [Default] = 0
         Large = 1
-        SmallWithText = 2
-        SmallWithoutText = 4
-        All = 7
     End Enum
 
     ''' <summary>A form with a ribbon.</summary>
@@ -253,17 +243,6 @@ Namespace DevExpress.XtraBars.Ribbon
             End Get
         End Property
 
-        ''' <summary>The page whose tab is selected.</summary>
-        Friend Property SelectedPage As RibbonPage
-            Get
-                Return _selectedPage
-            End Get
-            Set(value As RibbonPage)
-                _selectedPage = value
-                If value IsNot Nothing AndAlso value.Tab IsNot Nothing AndAlso _tabs.TabPages.Contains(value.Tab) Then _tabs.SelectedTab = value.Tab
-            End Set
-        End Property
-
         Friend Function FindItem(name As String) As BarItem
             For Each i As BarItem In Items
                 If i.Name = name Then Return i
@@ -289,8 +268,9 @@ Namespace DevExpress.XtraBars.Ribbon
             Dim doc As XElement = XElement.Load(fileName)
             Dim name As String = CStr(doc.Attribute("SelectedPage"))
             For Each p As RibbonPage In Pages
-                If p.Name = name Then SelectedPage = p
+                If p.Name = name Then _selectedPage = p
             Next
+            RefreshItems()
         End Sub
 
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
@@ -335,7 +315,7 @@ Namespace DevExpress.XtraBars.Ribbon
                         If Not siblings.Contains(l.Item) Then siblings.Add(l.Item)
                         RemoveHandler l.Item.Changed, AddressOf Changed
                         AddHandler l.Item.Changed, AddressOf Changed
-                        l.Control = l.Item.CreateControl(l)
+                        l.Control = l.Item.CreateControl()
                         box.Controls.Add(l.Control)
                     Next
                     tp.Controls.Add(box)

@@ -1,6 +1,6 @@
 ' Stands in for DevExpress.LookAndFeel and DevExpress.Skins (DevExpress.Utils.dll): the application's look
 ' (its skin name) and the skin manager that registers skin assemblies. The stand-in draws with the Windows
-' Forms system colours whatever the skin.
+' Forms system colours whatever the skin, so registering a skin assembly changes nothing.
 Imports System.Reflection
 
 Namespace DevExpress.LookAndFeel
@@ -20,19 +20,14 @@ End Namespace
 
 Namespace DevExpress.Skins
 
-    ''' <summary>Keeps the skin assemblies registered with it.</summary>
+    ''' <summary>Skins forms and registers skin assemblies; nothing to do here.</summary>
     Public Class SkinManager
         Public Shared ReadOnly Property [Default] As New SkinManager
-        Friend Shared Property FormSkinsEnabled As Boolean
-
-        Public ReadOnly Property RegisteredAssemblies As New List(Of Assembly)
 
         Public Shared Sub EnableFormSkins()
-            FormSkinsEnabled = True
         End Sub
 
         Public Sub RegisterAssembly(asm As Assembly)
-            If Not RegisteredAssemblies.Contains(asm) Then RegisteredAssemblies.Add(asm)
         End Sub
     End Class
 
@@ -49,16 +44,9 @@ Namespace DevExpress.Skins
 
     ''' <summary>A skin: its elements by name, each with the system colours.</summary>
     Public Class Skin
-        Private ReadOnly _elements As New Dictionary(Of String, SkinElement)
-
         Default Public ReadOnly Property Item(name As String) As SkinElement
             Get
-                Dim e As SkinElement = Nothing
-                If Not _elements.TryGetValue(name, e) Then
-                    e = New SkinElement
-                    _elements(name) = e
-                End If
-                Return e
+                Return New SkinElement
             End Get
         End Property
     End Class
@@ -69,15 +57,8 @@ Namespace DevExpress.Skins
 
         Public Const SkinForm As String = "Form"
 
-        Private Shared ReadOnly Skins As New Dictionary(Of String, Skin)
-
         Public Shared Function GetSkin(lookAndFeel As DevExpress.LookAndFeel.UserLookAndFeel) As Skin
-            Dim s As Skin = Nothing
-            If Not Skins.TryGetValue(lookAndFeel.SkinName, s) Then
-                s = New Skin
-                Skins(lookAndFeel.SkinName) = s
-            End If
-            Return s
+            Return New Skin
         End Function
     End Class
 

@@ -99,9 +99,6 @@ Namespace DevExpress.XtraSplashScreen
         Private ReadOnly _formType As Type
         Private _form As DevExpress.XtraWaitForm.WaitForm
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(parentForm As Form, waitFormType As Type, useFadeIn As Boolean, useFadeOut As Boolean)
             _parent = parentForm
             _formType = waitFormType

@@ -11,27 +11,17 @@ Namespace DevExpress.Utils
     End Enum
 
     Public Enum HorzAlignment
-        [Default] = 0
         Near = 1
         Center = 2
         Far = 3
     End Enum
 
     Public Enum EditorShowMode
-        [Default] = 0
-        MouseDown = 1
-        MouseUp = 2
         Click = 3
-        MouseDownFocused = 4
-        DoubleClick = 5
     End Enum
 
     Public Enum Locations
-        [Default] = 0
-        Left = 1
-        Top = 2
         Right = 3
-        Bottom = 4
     End Enum
 
     ''' <summary>Which of an appearance's settings are in use.</summary>
@@ -103,22 +93,22 @@ Namespace DevExpress.Utils
 
     ''' <summary>A tool tip with a title and contents; bar items show it as their tool tip text.</summary>
     Public Class SuperToolTip
-        Public Property Title As String = ""
-        Public Property Contents As String = ""
+        Private _title As String = ""
+        Private _contents As String = ""
 
         ''' <summary>Raised after Setup, so the owner can refresh its tool tip.</summary>
         Public Event Changed As EventHandler
 
         Public Sub Setup(args As SuperToolTipSetupArgs)
-            Title = args.Title.Text
-            Contents = args.Contents.Text
+            _title = args.Title.Text
+            _contents = args.Contents.Text
             RaiseEvent Changed(Me, EventArgs.Empty)
         End Sub
 
         Public Overrides Function ToString() As String
-            If String.IsNullOrEmpty(Title) Then Return Contents
-            If String.IsNullOrEmpty(Contents) Then Return Title
-            Return Title & Environment.NewLine & Contents
+            If String.IsNullOrEmpty(_title) Then Return _contents
+            If String.IsNullOrEmpty(_contents) Then Return _title
+            Return _title & Environment.NewLine & _contents
         End Function
     End Class
 
