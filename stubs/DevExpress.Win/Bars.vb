@@ -239,8 +239,8 @@ Namespace DevExpress.XtraBars
 
     ''' <summary>
     ''' An item that shows an editor made from Edit (its caption beside it). EditValue follows what the user
-    ''' enters and raises EditValueChanged; the editor raises Edit's events (Validating and the rest) with
-    ''' itself as sender; entering the editor raises ShowingEditor.
+    ''' enters and raises EditValueChanged; the editor raises Edit's events with itself as sender, Validating
+    ''' only when the user leaves it after changing its value; entering the editor raises ShowingEditor.
     ''' </summary>
     Public Class BarEditItem
         Inherits BarItem
@@ -277,6 +277,7 @@ Namespace DevExpress.XtraBars
             If Edit IsNot Nothing Then
                 Dim ed As BaseEdit = Edit.CreateEditor()
                 ed.Width = EditWidth
+                ed.InPlace = True
                 ed.EditValue = _editValue
                 AddHandler ed.EditValueChanged, Sub() EditValue = ed.EditValue
                 AddHandler ed.Enter, Sub() RaiseEvent ShowingEditor(Me, New ItemCancelEventArgs)

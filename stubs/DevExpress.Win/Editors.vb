@@ -26,6 +26,10 @@ Namespace DevExpress.XtraEditors
         Private _editValue As Object
         ''' <summary>True while the editor updates its inner control itself.</summary>
         Protected Updating As Boolean
+        ''' <summary>An in-place editor (a bar's) raises Validating only once the user has changed its value.</summary>
+        Friend InPlace As Boolean
+        ''' <summary>The user changed the value since it was last set by code or validated.</summary>
+        Private _modified As Boolean
 
         Public Event EditValueChanged As EventHandler
 
@@ -82,6 +86,7 @@ Namespace DevExpress.XtraEditors
                     Return
                 End If
                 _editValue = value
+                _modified = False
                 ShowValue()
                 OnEditValueChanged()
             End Set
@@ -112,6 +117,7 @@ Namespace DevExpress.XtraEditors
                 Return
             End If
             _editValue = e.NewValue
+            _modified = True
             If Not Object.Equals(e.NewValue, newValue) Then ShowValue()
             OnEditValueChanged()
         End Sub
@@ -134,7 +140,9 @@ Namespace DevExpress.XtraEditors
 
         Protected Overrides Sub OnValidating(e As CancelEventArgs)
             MyBase.OnValidating(e)
+            If InPlace AndAlso Not _modified Then Return
             _properties.RaiseValidating(Me, e)
+            If Not e.Cancel Then _modified = False
         End Sub
 
         Protected Overrides Sub OnGotFocus(e As EventArgs)

@@ -25,6 +25,8 @@ Public Class ReportTests
     Private choosingLogo As Boolean
 
     Public Sub New()
+        ' Mono's file dialog opens on the user's desktop folder and stops on a message where it is missing.
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory))
         ' Reads and closes the preview, and answers message boxes, as a user would.
         AddHandler answerer.Tick, Sub()
                                       For Each f As Form In Application.OpenForms.Cast(Of Form)().ToList()

@@ -43,4 +43,32 @@ Public Class StartTests
         form.Close()
         DBLockFileStream.Close()
     End Sub
+
+    ' Job 4 (and closing after the program has filled in a port, as Detect Port does).
+    <Fact>
+    Public Sub ComPortTypedByHand_IsCheckedAndSaved_AndAPortTheProgramFilledInDoesNotStopTheClose()
+        Registry.SetValue(ProductRegistryKey, "CommPort", "/dev/ttyUSB0")
+        Dim form = StartMainForm()
+        Assert.Equal("/dev/ttyUSB0", form.iEditComPort.EditValue)
+        form.Close()
+        Assert.True(form.IsDisposed)
+        DBLockFileStream.Close()
+
+        form = StartMainForm()
+        Dim editor = AllControls(form).OfType(Of DevExpress.XtraEditors.TextEdit)().First(Function(e) e.Properties Is form.riTextComPort)
+        For Each typed In {"COM100", "/dev/ttyUSB0", "COMAB"}
+            editor.Controls(0).Text = typed
+            form.Close()
+            Assert.False(form.IsDisposed, typed)
+        Next
+        editor.Controls(0).Text = "COM7"
+        form.Close()
+        Assert.True(form.IsDisposed)
+        Assert.Equal("COM7", Registry.GetValue(ProductRegistryKey, "CommPort", ""))
+        DBLockFileStream.Close()
+    End Sub
+
+    Private Shared Function AllControls(parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
+    End Function
 End Class
