@@ -229,6 +229,7 @@ Namespace DevExpress.Xpo
                 TryCast(newValue, XPBaseObject)?.LoadedAssociation(member.AssociationName)?.InternalAdd(Me)
             End If
             RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(propertyName))
+            _session.RaiseObjectChanged(Me)
         End Sub
 
         ''' <summary>This object's collection for the association, if it has been read.</summary>
@@ -286,6 +287,9 @@ Namespace DevExpress.Xpo
         Friend ReadOnly NewObjects As New List(Of XPBaseObject)
         Friend ReadOnly ChangedObjects As New HashSet(Of XPBaseObject)
         Friend ReadOnly DeletedObjects As New List(Of XPBaseObject)
+
+        ''' <summary>An object of the session changed: set by code or read again with other values (sender: the object).</summary>
+        Friend Event ObjectChanged As EventHandler
 
         Public Sub New()
         End Sub
@@ -464,6 +468,7 @@ Namespace DevExpress.Xpo
         End Function
 
         Friend Sub ApplyRow(obj As XPBaseObject, row As StoreRow)
+            Dim changed As Boolean
             _loading += 1
             Try
                 For Each m In XPClassInfo.Get(obj.GetType()).Members
@@ -476,11 +481,18 @@ Namespace DevExpress.Xpo
                             value = AccessConnectionProvider.FromText(text, m.Property.PropertyType)
                         End If
                     End If
+                    Dim oldValue = m.Property.GetValue(obj, Nothing)
                     m.Property.SetValue(obj, value, Nothing)
+                    If Not Object.Equals(oldValue, m.Property.GetValue(obj, Nothing)) Then changed = True
                 Next
             Finally
                 _loading -= 1
             End Try
+            If changed Then RaiseObjectChanged(obj)
+        End Sub
+
+        Friend Sub RaiseObjectChanged(obj As XPBaseObject)
+            RaiseEvent ObjectChanged(obj, EventArgs.Empty)
         End Sub
 
         Private Shared Function BuildRow(obj As XPBaseObject) As StoreRow
@@ -603,8 +615,43 @@ Namespace DevExpress.Xpo
         Private _loadingEnabled As Boolean = True
         Private ReadOnly _owner As XPBaseObject
         Private ReadOnly _ownerMember As XPMemberInfo
+        Private _listChanged As ListChangedEventHandler
+        ' The session whose object changes the list passes on, while it is loaded and has listeners.
+        Private _watched As Session
 
-        Public Event ListChanged As ListChangedEventHandler Implements IBindingList.ListChanged
+        ''' <summary>A change of one of its objects comes as ItemChanged, as long as something listens.</summary>
+        Public Custom Event ListChanged As ListChangedEventHandler Implements IBindingList.ListChanged
+            AddHandler(value As ListChangedEventHandler)
+                _listChanged = CType([Delegate].Combine(_listChanged, value), ListChangedEventHandler)
+                Watch()
+            End AddHandler
+            RemoveHandler(value As ListChangedEventHandler)
+                _listChanged = CType([Delegate].Remove(_listChanged, value), ListChangedEventHandler)
+                Watch()
+            End RemoveHandler
+            RaiseEvent(sender As Object, e As ListChangedEventArgs)
+                If _listChanged IsNot Nothing Then _listChanged.Invoke(sender, e)
+            End RaiseEvent
+        End Event
+
+        Private Sub Watch()
+            Dim target As Session = If(_listChanged IsNot Nothing AndAlso _loaded, If(_session, XpoDefault.Session), Nothing)
+            If target Is _watched Then Return
+            If _watched IsNot Nothing Then RemoveHandler _watched.ObjectChanged, AddressOf ObjectChanged
+            _watched = target
+            If target IsNot Nothing Then AddHandler target.ObjectChanged, AddressOf ObjectChanged
+        End Sub
+
+        Private Sub ObjectChanged(sender As Object, e As EventArgs)
+            Dim index = If(_loaded, _list.IndexOf(sender), -1)
+            If index >= 0 Then RaiseEvent ListChanged(Me, New ListChangedEventArgs(ListChangedType.ItemChanged, index))
+        End Sub
+
+        Protected Overrides Sub Dispose(disposing As Boolean)
+            _listChanged = Nothing
+            Watch()
+            MyBase.Dispose(disposing)
+        End Sub
 
         Public Property DisplayableProperties As String
         Public Property DeleteObjectOnRemove As Boolean
@@ -634,6 +681,7 @@ Namespace DevExpress.Xpo
             End Get
             Set(value As Session)
                 _session = value
+                Watch()
                 Invalidate()
             End Set
         End Property
@@ -707,6 +755,7 @@ Namespace DevExpress.Xpo
             End If
             _loaded = True
             SortList()
+            Watch()
         End Sub
 
         Private Sub SortList()

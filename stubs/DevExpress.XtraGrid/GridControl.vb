@@ -1,11 +1,13 @@
 ' Stand-in for DevExpress.XtraGrid.GridControl (DevExpress.XtraGrid.dll), built on a Windows Forms DataGridView
 ' in virtual mode. It shows its MainView's visible columns over its DataSource (an IList, an IListSource such as a
 ' DataTable, an XPCollection through IList/IBindingList/ITypedList), reading each field, dotted paths too, through
-' PropertyDescriptors. A row handle is the row's index in the list. Mouse, keyboard, focus and paint events are
+' PropertyDescriptors. A row handle is the row's index among the list's items that fit the view's ActiveFilterCriteria
+' (evaluated as XPO evaluates criteria), the index in the list where it has none. Mouse, keyboard, focus and paint events are
 ' handed to the MainView, which raises the events the real grid's views raise; a column's ColumnEdit shows its
 ' editor over the cell, and the value is written back to the row.
 Imports System.ComponentModel
 Imports System.Runtime.CompilerServices
+Imports DevExpress.Data.Filtering
 Imports DevExpress.Utils
 Imports DevExpress.XtraEditors
 Imports DevExpress.XtraEditors.Repository
@@ -38,6 +40,8 @@ Namespace DevExpress.XtraGrid
         Private _dataSource As Object
         Private _list As IList
         Private _bindingList As IBindingList
+        ' The list indexes of the rows shown, where the view has a filter.
+        Private _shown As List(Of Integer)
         Private _view As BaseView
         Private _initCount As Integer
         Private _updateCount As Integer
@@ -151,19 +155,34 @@ Namespace DevExpress.XtraGrid
         Friend ReadOnly Property ListCount As Integer
             Get
                 If _list Is Nothing Then Return 0
+                If _shown IsNot Nothing Then Return _shown.Count
                 Return _list.Count
             End Get
         End Property
 
         Friend Function GetRowObject(rowHandle As Integer) As Object
             If rowHandle < 0 OrElse rowHandle >= ListCount Then Return Nothing
-            Return _list(rowHandle)
+            Return _list(If(_shown Is Nothing, rowHandle, _shown(rowHandle)))
+        End Function
+
+        ''' <summary>Takes the rows that fit the view's ActiveFilterCriteria (all of them where it has none).</summary>
+        Private Sub ApplyFilter()
+            Dim criteria As CriteriaOperator = If(View Is Nothing, Nothing, View.ActiveFilterCriteria)
+            _shown = Nothing
+            If criteria IsNot Nothing AndAlso _list IsNot Nothing Then _shown = Enumerable.Range(0, _list.Count).Where(Function(i) criteria.Fit(_list(i))).ToList()
+        End Sub
+
+        ''' <summary>The row handle of an index in the list; -1 for an item the filter leaves out.</summary>
+        Private Function RowHandleOf(listIndex As Integer) As Integer
+            If _shown Is Nothing Then Return listIndex
+            Return _shown.IndexOf(listIndex)
         End Function
 
         ''' <summary>Reloads all rows and focuses (and selects) the row focusRow, or the last row.</summary>
         Private Sub ReloadRows(focusRow As Integer)
             If _initCount > 0 OrElse _updateCount > 0 Then Return
             HideEditor()
+            ApplyFilter()
             Dim n As Integer = If(ColumnCount = 0, 0, ListCount)
             AsInput(Sub()
                         RowCount = 0
@@ -188,16 +207,19 @@ Namespace DevExpress.XtraGrid
         Private Sub HandleListChange(e As ListChangedEventArgs)
             Select Case e.ListChangedType
                 Case ListChangedType.ItemChanged
-                    If e.NewIndex >= 0 AndAlso e.NewIndex < RowCount Then InvalidateRow(e.NewIndex)
+                    Dim row As Integer = RowHandleOf(e.NewIndex)
+                    If row >= 0 AndAlso row < RowCount Then InvalidateRow(row)
                 Case ListChangedType.ItemAdded, ListChangedType.ItemDeleted
                     If _initCount > 0 OrElse _updateCount > 0 OrElse ColumnCount = 0 Then Return
                     HideEditor()
+                    ApplyFilter()
+                    Dim row As Integer = RowHandleOf(e.NewIndex)
                     AsInput(Sub()
                                 RowCount = ListCount
-                                If e.ListChangedType = ListChangedType.ItemAdded AndAlso e.NewIndex >= 0 AndAlso e.NewIndex < RowCount Then
-                                    FocusCell(e.NewIndex, -1)
+                                If e.ListChangedType = ListChangedType.ItemAdded AndAlso row >= 0 AndAlso row < RowCount Then
+                                    FocusCell(row, -1)
                                 ElseIf CurrentCell Is Nothing AndAlso RowCount > 0 Then
-                                    FocusCell(Math.Min(e.NewIndex, RowCount - 1), -1)
+                                    FocusCell(Math.Max(0, Math.Min(row, RowCount - 1)), -1)
                                 End If
                                 Invalidate()
                             End Sub)
@@ -424,6 +446,20 @@ Namespace DevExpress.XtraGrid
         ' and selection are put back as they were.
         Protected Overrides Sub OnHandleCreated(e As EventArgs)
             KeepFocus(Sub() MyBase.OnHandleCreated(e))
+        End Sub
+
+        ' Mono keeps the offset that a row was scrolled to while the grid was too small to show it (as it is
+        ' before its form's layout): once every row fits, the rows are loaded again, keeping focus and selection.
+        Protected Overrides Sub OnSizeChanged(e As EventArgs)
+            MyBase.OnSizeChanged(e)
+            Dim room As Integer = ClientSize.Height - If(ColumnHeadersVisible, ColumnHeadersHeight, 0) - If(HorizontalScrollBar.Visible, HorizontalScrollBar.Height, 0)
+            If VerticalScrollingOffset > 0 AndAlso Rows.GetRowsHeight(DataGridViewElementStates.Visible) <= room Then
+                Dim n As Integer = RowCount
+                KeepFocus(Sub()
+                              RowCount = 0
+                              RowCount = n
+                          End Sub)
+            End If
         End Sub
 
         Protected Overrides Sub OnBindingContextChanged(e As EventArgs)

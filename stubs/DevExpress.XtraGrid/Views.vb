@@ -5,6 +5,7 @@
 ' the bands only group and order their columns.
 Imports System.ComponentModel
 Imports System.Xml.Linq
+Imports DevExpress.Data.Filtering
 Imports DevExpress.Utils
 Imports DevExpress.XtraEditors
 Imports DevExpress.XtraGrid.Columns
@@ -228,8 +229,26 @@ Namespace DevExpress.XtraGrid.Views.Grid
             End Get
         End Property
 
-        Public Property ActiveFilterString As String = ""
-        Public Property ActiveFilterCriteria As Object
+        Private _filter As CriteriaOperator
+
+        ''' <summary>The filter as text: setting it sets ActiveFilterCriteria.</summary>
+        Public WriteOnly Property ActiveFilterString As String
+            Set(value As String)
+                ActiveFilterCriteria = CriteriaOperator.Parse(value)
+            End Set
+        End Property
+
+        ''' <summary>The rows shown are those that fit it.</summary>
+        Public Property ActiveFilterCriteria As CriteriaOperator
+            Get
+                Return _filter
+            End Get
+            Set(value As CriteriaOperator)
+                If value Is _filter Then Return
+                _filter = value
+                RefreshData()
+            End Set
+        End Property
 
         Public Event FocusedRowChanged As EventHandler(Of FocusedRowChangedEventArgs)
         Public Event SelectionChanged As EventHandler(Of DevExpress.Data.SelectionChangedEventArgs)

@@ -5,6 +5,7 @@ Imports System.IO.Ports
 Imports System.Text
 Imports System.Text.RegularExpressions
 Imports System.Threading
+Imports Microsoft.Win32
 Imports Xunit
 Imports DevExpress.Xpo
 Imports DevExpress.Xpo.DB
@@ -17,9 +18,8 @@ Imports ExpressDB
 ' LD_PRELOAD=stubs/ptyserial/bin/libptyserial.so (test.sh sets it). The tests of this class run
 ' one after another, so only one simulated instrument is attached at a time.
 Public Class InstrumentTests
-    Implements IDisposable
+    Inherits ProgramHome
 
-    Private ReadOnly folder As String = Path.Combine(Path.GetTempPath(), "InstrumentTests_" & Guid.NewGuid().ToString("N"))
     Private instrument As Process
     Private port As String
     Private ReadOnly output As New StringBuilder()
@@ -64,21 +64,18 @@ freq = 2.0 6.0 -1.0 95 P
 "
 
     Public Sub New()
-        Directory.CreateDirectory(folder)
         Assert.True(If(Environment.GetEnvironmentVariable("LD_PRELOAD"), "").Contains("libptyserial"), "run with LD_PRELOAD=stubs/ptyserial/bin/libptyserial.so")
     End Sub
 
-    Public Sub Dispose() Implements IDisposable.Dispose
+    Public Overrides Sub Dispose()
         timers.ForEach(Sub(t) t.Dispose())
         StopInstrument()
-        XpoDefault.DataLayer = Nothing
-        XpoDefault.Session = Nothing
-        Directory.Delete(folder, True)
+        MyBase.Dispose()
     End Sub
 
     ''' <summary>Starts the simulated instrument on a tests file and waits for the port it names.</summary>
     Private Sub StartInstrument(tests As String)
-        Dim testsFile As String = Path.Combine(folder, "tests.txt")
+        Dim testsFile As String = Path.Combine(home, "tests.txt")
         File.WriteAllText(testsFile, tests)
         Dim exe As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Instrument.exe")
         instrument = Process.Start(New ProcessStartInfo("mono", """" & exe & """ """ & testsFile & """") With {
@@ -157,7 +154,7 @@ freq = 2.0 6.0 -1.0 95 P
     ''' <summary>A database of the XPO stand-in in a temp file, with the unnamed patient and the database ID as MainForm.SetupDatabase makes them.</summary>
     Private Function OpenDatabase() As UnitOfWork
         Dim toDispose As IDisposable() = Nothing
-        XpoDefault.DataLayer = XpoDefault.GetDataLayer(AccessConnectionProvider.GetConnectionString(Path.Combine(folder, "WA_Patient.mdb")), Nothing, AutoCreateOption.DatabaseAndSchema, toDispose)
+        XpoDefault.DataLayer = XpoDefault.GetDataLayer(AccessConnectionProvider.GetConnectionString(Path.Combine(home, "WA_Patient.mdb")), Nothing, AutoCreateOption.DatabaseAndSchema, toDispose)
         XpoDefault.Session = Nothing
         Dim uow As New UnitOfWork()
         Dim unnamed As New Patient(uow) With {.UnNamed = True, .LastName = " Unnamed"}
@@ -267,6 +264,63 @@ freq = 2.0 6.0 -1.0 95 P
         Assert.Equal(3, TransferResults())
         Assert.Null(BinaryTransfer.LastNameArray)
         Assert.Equal(0, BinaryTransfer.TestResults(0).PatientOID)
+    End Sub
+
+    ''' <summary>Opens the Store Names window from the main window's ribbon, as its user does.</summary>
+    Private Shared Function OpenStoreNames(form As MainForm) As StoreNames
+        form.iNames.PerformClick()
+        Application.DoEvents()
+        Return Application.OpenForms.OfType(Of StoreNames)().Single()
+    End Function
+
+    ''' <summary>Clicks Store and waits until the window closes itself, as it does once the instrument has the list.</summary>
+    Private Sub Store(names As StoreNames)
+        names.StoreNamesButton.PerformClick()
+        Dim until As Date = Now.AddMinutes(2)
+        While Not names.IsDisposed AndAlso Now < until
+            Application.DoEvents()
+            Thread.Sleep(20)
+        End While
+        Assert.True(names.IsDisposed, "the Store Names window did not close")
+    End Sub
+
+    Private Function InstrumentSaid(text As String) As Boolean
+        SyncLock output
+            Return output.ToString().Contains(text)
+        End SyncLock
+    End Function
+
+    <Fact>
+    Public Sub Job6_StoreNamesWindow_StoresTheDroppedPatients_ListsThemWhenReopened_AndAnEmptyListClearsThem()
+        StartInstrument(TESTS)
+        Registry.SetValue(ProductRegistryKey, "CommPort", port)
+        ' The list is kept in the folder the program starts from.
+        Environment.CurrentDirectory = home
+        Dim form = StartMainForm()
+        Dim uow As New UnitOfWork()
+        AddPatient(uow, "Ann", "Adams")
+        AddPatient(uow, "Bob", "Baker")
+        form.XpCollPatients.Reload()
+        Dim dragged = form.XpCollPatients.Cast(Of Patient)().Where(Function(p) Not p.UnNamed).ToArray()
+
+        Dim names = OpenStoreNames(form)
+        GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
+            Invoke(names.GridControl1, {New DragEventArgs(New DataObject(dragged), 0, 0, 0, DragDropEffects.Move, DragDropEffects.Move)})
+        Store(names)
+        Assert.True(InstrumentSaid("name 1: Adams Ann"), output.ToString())
+        Assert.True(InstrumentSaid("name 2: Baker Bob"), output.ToString())
+        Dim stored As New XPCollection(Of Patient)(New UnitOfWork(), CriteriaOperator.Parse("ScreeningStatus = '1'"))
+        Assert.Equal({"Adams", "Baker"}, stored.Select(Function(p) p.LastName).OrderBy(Function(n) n))
+
+        ' Reopened, the window lists the stored patients, on screen and without the unnamed patient.
+        names = OpenStoreNames(form)
+        Dim view = names.GridView1
+        Assert.Equal({"Adams", "Baker"}, Enumerable.Range(0, view.RowCount).Select(Function(h) CType(view.GetRow(h), Patient).LastName))
+        Assert.Equal(2, names.GridControl1.DisplayedRowCount(False))
+
+        names.ClearListButton.PerformClick()
+        Store(names)
+        Assert.True(InstrumentSaid("names cleared"), output.ToString())
     End Sub
 
 End Class
