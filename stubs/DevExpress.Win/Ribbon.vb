@@ -440,9 +440,6 @@ Namespace DevExpress.XtraBars.Ribbon
         Inherits Component
         Implements ISupportInitialize
 
-        Public Sub New()
-        End Sub
-
         Public Sub New(container As IContainer)
             container.Add(Me)
         End Sub

@@ -18,7 +18,6 @@ Imports DevExpress.XtraGrid.Views.Grid
 Namespace DevExpress.XtraGrid
 
     Public Enum ColumnSortMode
-        [Default] = 0
         DisplayText = 2
     End Enum
 

@@ -1,6 +1,6 @@
 ' Stand-in for the views of DevExpress.XtraGrid (DevExpress.XtraGrid.dll): DevExpress.XtraGrid.Views.Base,
 ' .Views.Grid, .Views.Grid.ViewInfo and .Views.BandedGrid. A view holds the columns and options of its GridControl
-' and gives its rows by row handle (the row's index in the data source), its focus and selection, hit tests,
+' and gives its rows by row handle (the row's index among those that fit its ActiveFilterCriteria), its focus and selection, hit tests,
 ' layouts saved as XML (column order, visibility, width), and the events the real views raise. In a banded view
 ' the bands only group and order their columns.
 Imports System.ComponentModel
@@ -17,13 +17,11 @@ Imports DevExpress.XtraGrid.Views.Grid.ViewInfo
 Namespace DevExpress.XtraGrid.Views.Base
 
     Public Enum ShowButtonModeEnum
-        [Default] = 0
         ShowForFocusedRow = 3
         ShowOnlyInEditor = 4
     End Enum
 
     Public Enum ShowFilterPanelMode
-        [Default] = 0
         ShowAlways = 1
         Never = 2
     End Enum
@@ -113,7 +111,6 @@ End Namespace
 Namespace DevExpress.XtraGrid.Views.Grid.ViewInfo
 
     Public Enum GridHitTest
-        None = 0
         EmptyRow = 1
         RowCell = 3
         RowIndicator = 4
