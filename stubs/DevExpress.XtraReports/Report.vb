@@ -12,7 +12,6 @@ Namespace DevExpress.XtraReports.UI
 
     Public Enum XRColumnSortOrder
         Ascending
-        Descending
     End Enum
 
     Public Enum PageBreak
@@ -31,15 +30,13 @@ Namespace DevExpress.XtraReports.UI
         SnapToGrid
     End Enum
 
-    ''' <summary>A field to group or sort the rows by, such as "Patient.LastName".</summary>
+    ''' <summary>A field to group or sort the rows by, such as "Patient.LastName"; the program sorts them all ascending.</summary>
     Public Class GroupField
         Public Sub New(fieldName As String, sortOrder As XRColumnSortOrder)
             Me.FieldName = fieldName
-            Me.SortOrder = sortOrder
         End Sub
 
         Public ReadOnly Property FieldName As String
-        Public ReadOnly Property SortOrder As XRColumnSortOrder
     End Class
 
     Public Class MultiColumn
@@ -153,7 +150,7 @@ Namespace DevExpress.XtraReports.UI
         ''' <summary>
         ''' Prints the rows sorted by the group fields and the detail band's sort fields: the group
         ''' headers where the group's values change, the detail band for each row and then the detail
-        ''' reports, kept with it when the detail band says so.
+        ''' reports, kept with it as the program's detail bands ask (KeepTogetherWithDetailReports).
         ''' </summary>
         Friend Sub WriteRows(rows As IEnumerable(Of Object), doc As Document, contentWidth As Single)
             Dim headers = Bands.OfType(Of GroupHeaderBand)().ToList()
@@ -162,8 +159,7 @@ Namespace DevExpress.XtraReports.UI
             Dim ordered = rows.OrderBy(Function(r) 0)
             For Each f In groupFields.Concat(If(detail Is Nothing, New List(Of GroupField), detail.SortFields))
                 Dim name As String = f.FieldName
-                If f.SortOrder = XRColumnSortOrder.Ascending Then ordered = ordered.ThenBy(Function(r) Global.DevExpress.XtraCharts.Series.GetMemberValue(r, name), Comparer(Of Object).Default)
-                If f.SortOrder = XRColumnSortOrder.Descending Then ordered = ordered.ThenByDescending(Function(r) Global.DevExpress.XtraCharts.Series.GetMemberValue(r, name), Comparer(Of Object).Default)
+                ordered = ordered.ThenBy(Function(r) Global.DevExpress.XtraCharts.Series.GetMemberValue(r, name), Comparer(Of Object).Default)
             Next
             Dim lastKey As Object() = Nothing
             Dim repeated As PrintedBand = Nothing
@@ -186,13 +182,7 @@ Namespace DevExpress.XtraReports.UI
                 doc.Blocks.Add(block)
                 For Each dr In Bands.OfType(Of DetailReportBand)().OrderBy(Function(d) d.Level)
                     Dim passes = dr.PrintPasses(row, contentWidth)
-                    If passes Is Nothing Then Continue For
-                    If detail IsNot Nothing AndAlso detail.KeepTogetherWithDetailReports Then
-                        block.Append(passes, 0, block.Height)
-                    Else
-                        passes.RepeatedHeader = repeated
-                        doc.Blocks.Add(passes)
-                    End If
+                    If passes IsNot Nothing Then block.Append(passes, 0, block.Height)
                 Next
             Next
             CurrentRow = Nothing

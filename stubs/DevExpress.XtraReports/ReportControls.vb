@@ -243,7 +243,7 @@ Namespace DevExpress.XtraReports.UI
         Inherits XRControl
         Implements ISupportInitialize
 
-        Private ReadOnly chart As New PrintedChart
+        Private ReadOnly chart As New ChartControl
         ''' <summary>For each series bound through a list of the row, that list's member ("Frequencies").</summary>
         Private ReadOnly rowLists As New Dictionary(Of DevExpress.XtraCharts.Series, String)
 
@@ -312,22 +312,12 @@ Namespace DevExpress.XtraReports.UI
             Dim dpi As Single = Report.Dpi
             Dim size As New Size(Math.Max(1, CInt(bounds.Width * 96 / dpi)), Math.Max(1, CInt(bounds.Height * 96 / dpi)))
             Dim picture As New Bitmap(size.Width * 2, size.Height * 2)
-            picture.SetResolution(192, 192)
             Using g As Graphics = Graphics.FromImage(picture)
                 g.ScaleTransform(2, 2)
-                chart.DrawTo(g, size)
+                ChartPainter.Draw(chart, g, New Rectangle(Point.Empty, size), Nothing)
             End Using
             band.Add(New PageItem With {.Bounds = bounds, .Image = picture, .Sizing = ImageSizeMode.StretchImage, .Borders = Borders}, False)
         End Sub
-
-        Private Class PrintedChart
-            Inherits ChartControl
-
-            Public Sub DrawTo(g As Graphics, size As Size)
-                Me.Size = size
-                OnPaint(New PaintEventArgs(g, New Rectangle(Point.Empty, size)))
-            End Sub
-        End Class
     End Class
 
 End Namespace
