@@ -149,8 +149,8 @@ Namespace DevExpress.XtraCharts
 
     Public Class Legend
         Public Property Name As String = ""
-        Public Property AlignmentHorizontal As LegendAlignmentHorizontal = LegendAlignmentHorizontal.RightOutside
-        Public Property AlignmentVertical As LegendAlignmentVertical = LegendAlignmentVertical.Top
+        Public Property AlignmentHorizontal As LegendAlignmentHorizontal
+        Public Property AlignmentVertical As LegendAlignmentVertical
         Public Property Direction As LegendDirection = LegendDirection.TopToBottom
         Public Property EquallySpacedItems As Boolean = True
         Public Property MarkerMode As LegendMarkerMode = LegendMarkerMode.Marker

@@ -101,15 +101,7 @@ Namespace DevExpress.XtraCharts
             Dim y As Integer = area.Top
             For Each r In rows
                 Dim total As Integer = r.Sum(Function(p) p.Value)
-                Dim x As Integer
-                Select Case chart.Legend.AlignmentHorizontal
-                    Case LegendAlignmentHorizontal.LeftOutside
-                        x = area.Left
-                    Case LegendAlignmentHorizontal.Center
-                        x = area.Left + (area.Width - total) \ 2
-                    Case Else
-                        x = area.Right - total
-                End Select
+                Dim x As Integer = If(chart.Legend.AlignmentHorizontal = LegendAlignmentHorizontal.Center, area.Left + (area.Width - total) \ 2, area.Left)
                 For Each p In r
                     Dim e As CustomDrawSeriesEventArgs = Nothing
                     Dim s = TryCast(p.Key, Series)

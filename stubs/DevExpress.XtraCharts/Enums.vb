@@ -23,16 +23,15 @@ Namespace DevExpress.XtraCharts
         Cross
     End Enum
 
-    ' LeftOutside and TopOutside (0) are also what a designer line that reads a missing resource sets.
+    ' Every chart sets both: the reports' charts to Center and TopOutside, the main window's to
+    ' LeftOutside and TopOutside (0), as a designer line that reads a missing resource does.
     Public Enum LegendAlignmentHorizontal
         LeftOutside
         Center
-        RightOutside
     End Enum
 
     Public Enum LegendAlignmentVertical
         TopOutside
-        Top
     End Enum
 
     Public Enum LegendDirection
