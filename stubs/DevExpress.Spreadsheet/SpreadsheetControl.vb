@@ -264,11 +264,10 @@ Namespace DevExpress.XtraSpreadsheet
                     End Using
                 End If
             Next
-            Dim rowStyle As Style = If(ws.RowStore.ContainsKey(c.TopRowIndex), ws.RowStore(c.TopRowIndex).Style, Nothing)
-            Dim style As Style = If(c.Style, rowStyle)
+            Dim style As Style = If(c.Style, ws.Rows(c.TopRowIndex).Style)
             If style IsNot Nothing AndAlso style.Name = BuiltInStyleId.Total.ToString() Then g.DrawLine(Pens.Black, r.Left, r.Top, r.Right, r.Top)
             Dim align As SpreadsheetHorizontalAlignment = c.Alignment.Horizontal
-            If align = SpreadsheetHorizontalAlignment.General AndAlso ws.ColumnStore.ContainsKey(c.LeftColumnIndex) Then align = ws.ColumnStore(c.LeftColumnIndex).Alignment.Horizontal
+            If align = SpreadsheetHorizontalAlignment.General Then align = ws.Columns(c.LeftColumnIndex).Alignment.Horizontal
             Dim sf As New StringFormat With {.LineAlignment = StringAlignment.Center, .Trimming = StringTrimming.EllipsisCharacter, .FormatFlags = StringFormatFlags.NoWrap}
             If align = SpreadsheetHorizontalAlignment.Center Then
                 sf.Alignment = StringAlignment.Center

@@ -1,6 +1,6 @@
 ' Stand-in for the DevExpress Spreadsheet document API (DevExpress.Spreadsheet): an in-memory
-' workbook of worksheets whose cells keep what the code sets (values, formulas, number formats,
-' styles, alignment), with rows, columns, ranges, merged ranges and conditional formats.
+' workbook of worksheets whose cells keep what the code sets (values, formulas, styles,
+' alignment), with rows, columns (number formats), ranges, merged ranges and conditional formats.
 Imports System.Globalization
 
 Namespace DevExpress.Spreadsheet
@@ -161,8 +161,6 @@ Namespace DevExpress.Spreadsheet
 
     Public Class Worksheet
         Friend ReadOnly CellStore As New Dictionary(Of Long, Cell)
-        Friend ReadOnly RowStore As New Dictionary(Of Integer, Row)
-        Friend ReadOnly ColumnStore As New Dictionary(Of Integer, Column)
 
         Public Sub New()
             Cells = New CellCollection(Me)
@@ -261,7 +259,6 @@ Namespace DevExpress.Spreadsheet
         End Sub
 
         Public Property Style As Style
-        Public Property NumberFormat As String = ""
         Public ReadOnly Property Alignment As New Alignment
 
         ''' <summary>The value set, or a formula's result.</summary>
@@ -294,12 +291,11 @@ Namespace DevExpress.Spreadsheet
             Me.Value = CellValue.FromObject(value)
         End Sub
 
-        ''' <summary>What the cell shows: its value (or formula result) in its own or its column's number format.</summary>
+        ''' <summary>What the cell shows: its value (or formula result) in its column's number format.</summary>
         Public ReadOnly Property DisplayText As String
             Get
                 Dim v As CellValue = Value
-                Dim format As String = NumberFormat
-                If format = "" AndAlso Worksheet.ColumnStore.ContainsKey(LeftColumnIndex) Then format = Worksheet.ColumnStore(LeftColumnIndex).NumberFormat
+                Dim format As String = Worksheet.Columns(LeftColumnIndex).NumberFormat
                 ' An Excel date format such as "dd-mmm-yy hh:mm" as a .NET one.
                 Dim dateFormat As String = format.Replace("mmm", "MMM").Replace("hh", "HH")
                 Select Case v.Type
@@ -373,6 +369,7 @@ Namespace DevExpress.Spreadsheet
 
     Public Class RowCollection
         Private ReadOnly sheet As Worksheet
+        Private ReadOnly rows As New Dictionary(Of Integer, Row)
 
         Friend Sub New(sheet As Worksheet)
             Me.sheet = sheet
@@ -380,8 +377,8 @@ Namespace DevExpress.Spreadsheet
 
         Default Public ReadOnly Property Item(index As Integer) As Row
             Get
-                If Not sheet.RowStore.ContainsKey(index) Then sheet.RowStore(index) = New Row(sheet, index)
-                Return sheet.RowStore(index)
+                If Not rows.ContainsKey(index) Then rows(index) = New Row(sheet, index)
+                Return rows(index)
             End Get
         End Property
 
@@ -395,6 +392,7 @@ Namespace DevExpress.Spreadsheet
 
     Public Class ColumnCollection
         Private ReadOnly sheet As Worksheet
+        Private ReadOnly columns As New Dictionary(Of Integer, Column)
 
         Friend Sub New(sheet As Worksheet)
             Me.sheet = sheet
@@ -402,8 +400,8 @@ Namespace DevExpress.Spreadsheet
 
         Default Public ReadOnly Property Item(index As Integer) As Column
             Get
-                If Not sheet.ColumnStore.ContainsKey(index) Then sheet.ColumnStore(index) = New Column(sheet, index)
-                Return sheet.ColumnStore(index)
+                If Not columns.ContainsKey(index) Then columns(index) = New Column(sheet, index)
+                Return columns(index)
             End Get
         End Property
 
