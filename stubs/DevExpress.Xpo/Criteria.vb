@@ -1,5 +1,6 @@
 ' Stand-in for DevExpress XPO criteria (DevExpress.Data.Filtering): parses the criteria texts the
-' program holds and evaluates them against objects in memory.
+' program holds and evaluates them against objects in memory. ToString gives the text back for what
+' the program prints (its export criteria: And, comparisons, properties, text and numbers).
 Imports System.Globalization
 Imports System.Reflection
 Imports DevExpress.Xpo
@@ -59,10 +60,8 @@ Namespace DevExpress.Data.Filtering
         End Function
 
         Public Overrides Function ToString() As String
-            If Value Is Nothing Then Return "Null"
-            If TypeOf Value Is String OrElse TypeOf Value Is Char Then Return "'" & CStr(Value).Replace("'", "''") & "'"
-            If TypeOf Value Is DateTime Then Return "#" & CDate(Value).ToString("yyyy-MM-dd HH:mm:ss.fffffff", CultureInfo.InvariantCulture) & "#"
-            Return Convert.ToString(ValueCompare.Normalize(Value), CultureInfo.InvariantCulture)
+            If TypeOf Value Is String Then Return "'" & CStr(Value).Replace("'", "''") & "'"
+            Return Convert.ToString(Value, CultureInfo.InvariantCulture)
         End Function
     End Class
 
@@ -136,11 +135,6 @@ Namespace DevExpress.Data.Filtering
             If IsNull Then Return Operand.Evaluate(obj) Is Nothing
             Return Not Operand.Fit(obj)
         End Function
-
-        Public Overrides Function ToString() As String
-            If IsNull Then Return Operand.ToString() & " Is Null"
-            Return "Not " & Operand.ToString()
-        End Function
     End Class
 
     Friend Class InOperator
@@ -156,10 +150,6 @@ Namespace DevExpress.Data.Filtering
             Dim a = Left.Evaluate(obj)
             Dim order As Integer
             Return Values.Any(Function(v) ValueCompare.TryCompare(a, v.Evaluate(obj), order) AndAlso order = 0)
-        End Function
-
-        Public Overrides Function ToString() As String
-            Return Left.ToString() & " In (" & String.Join(", ", Values) & ")"
         End Function
     End Class
 
@@ -177,11 +167,6 @@ Namespace DevExpress.Data.Filtering
         Friend Overrides Function Evaluate(obj As Object) As Object
             Dim items = TryCast(ObjectPath.GetValue(obj, CollectionProperty), IEnumerable)
             Return items IsNot Nothing AndAlso items.Cast(Of Object)().Any(Function(o) Condition.Fit(o))
-        End Function
-
-        Public Overrides Function ToString() As String
-            If CollectionProperty Is Nothing Then Return "Count()"
-            Return "[" & CollectionProperty & "][" & Condition.ToString() & "]"
         End Function
     End Class
 

@@ -706,10 +706,7 @@ Namespace DevExpress.Xpo
             End Set
         End Property
 
-        Public Property CriteriaString As String
-            Get
-                Return _criteria?.ToString()
-            End Get
+        Public WriteOnly Property CriteriaString As String
             Set(value As String)
                 Criteria = CriteriaOperator.Parse(value)
             End Set
