@@ -41,7 +41,6 @@ Namespace DevExpress.Spreadsheet
         ''' <summary>The value for an object the code sets: strings and chars are text, numbers numeric, dates DateTime.</summary>
         Friend Shared Function FromObject(v As Object) As CellValue
             If v Is Nothing OrElse TypeOf v Is DBNull Then Return New CellValue(Nothing, CellValueType.None)
-            If TypeOf v Is CellValue Then Return CType(v, CellValue)
             If TypeOf v Is String OrElse TypeOf v Is Char Then Return New CellValue(v.ToString(), CellValueType.Text)
             If TypeOf v Is Date Then Return New CellValue(v, CellValueType.DateTime)
             If TypeOf v Is Boolean Then Return New CellValue(v, CellValueType.Boolean)
@@ -262,20 +261,15 @@ Namespace DevExpress.Spreadsheet
         Public ReadOnly Property Alignment As New Alignment
 
         ''' <summary>The value set, or a formula's result.</summary>
-        Public Property Value As CellValue
+        Public ReadOnly Property Value As CellValue
             Get
                 If formulaText = "" Then Return valueObject
                 Try
-                    Dim result As Object = New DataTable().Compute(formulaText.TrimStart("="c), "")
-                    Return CellValue.FromObject(If(TypeOf result Is DBNull, Nothing, result))
+                    Return CellValue.FromObject(New DataTable().Compute(formulaText.TrimStart("="c), ""))
                 Catch ex As Exception
                     Return New CellValue("#VALUE!", CellValueType.Error)
                 End Try
             End Get
-            Set(value As CellValue)
-                valueObject = If(value, CellValue.FromObject(Nothing))
-                formulaText = ""
-            End Set
         End Property
 
         Public Property Formula As String
@@ -288,7 +282,8 @@ Namespace DevExpress.Spreadsheet
         End Property
 
         Public Sub SetValue(value As Object)
-            Me.Value = CellValue.FromObject(value)
+            valueObject = CellValue.FromObject(value)
+            formulaText = ""
         End Sub
 
         ''' <summary>What the cell shows: its value (or formula result) in its column's number format.</summary>
