@@ -304,8 +304,7 @@ freq = 2.0 6.0 -1.0 95 P
         Dim dragged = form.XpCollPatients.Cast(Of Patient)().Where(Function(p) Not p.UnNamed).ToArray()
 
         Dim names = OpenStoreNames(form)
-        GetType(Control).GetMethod("OnDragDrop", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).
-            Invoke(names.GridControl1, {New DragEventArgs(New DataObject(dragged), 0, 0, 0, DragDropEffects.Move, DragDropEffects.Move)})
+        Raise(names.GridControl1, "OnDragDrop", New DragEventArgs(New DataObject(dragged), 0, 0, 0, DragDropEffects.Move, DragDropEffects.Move))
         Store(names)
         Assert.True(InstrumentSaid("name 1: Adams Ann"), output.ToString())
         Assert.True(InstrumentSaid("name 2: Baker Bob"), output.ToString())

@@ -75,12 +75,6 @@ Public Class PatientsTests
             End Sub))
     End Sub
 
-    ''' <summary>Raises one of a control's input events (OnMouseDown, OnDragDrop...) as the user's action does.</summary>
-    Private Shared Sub Raise(control As Control, method As String, e As EventArgs)
-        GetType(Control).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(control, {e})
-        Application.DoEvents()
-    End Sub
-
     Private Shared Function CellBounds(grid As GridControl, column As GridColumn, row As Integer) As Rectangle
         Dim index = grid.Columns.Cast(Of DataGridViewColumn)().First(Function(c) c.Tag Is column).Index
         Return grid.GetCellDisplayRectangle(index, row, False)

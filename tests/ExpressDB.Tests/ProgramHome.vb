@@ -44,6 +44,17 @@ Public MustInherit Class ProgramHome
         Return form
     End Function
 
+    ''' <summary>Every control under a control, at any depth.</summary>
+    Protected Shared Function Descendants(parent As Control) As IEnumerable(Of Control)
+        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
+    End Function
+
+    ''' <summary>Raises one of a control's input events (OnMouseDown, OnDragDrop...) as the user's action does.</summary>
+    Protected Shared Sub Raise(control As Control, method As String, e As EventArgs)
+        GetType(Control).GetMethod(method, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(control, {e})
+        Application.DoEvents()
+    End Sub
+
     ''' <summary>The text of a message box (Mono's MessageBoxForm).</summary>
     Protected Shared Function MessageBoxText(f As Form) As String
         Return CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f))

@@ -108,15 +108,6 @@ Public Class ReportTests
         Next
     End Sub
 
-    Private Shared Iterator Function Descendants(c As Control) As IEnumerable(Of Control)
-        For Each child As Control In c.Controls
-            Yield child
-            For Each d In Descendants(child)
-                Yield d
-            Next
-        Next
-    End Function
-
     Private Shared Function PageText(page As Page) As String
         Return String.Join(vbLf, page.Items.Where(Function(i) Not String.IsNullOrEmpty(i.Text)).Select(Function(i) i.Text))
     End Function

@@ -55,7 +55,7 @@ Public Class StartTests
         DBLockFileStream.Close()
 
         form = StartMainForm()
-        Dim editor = AllControls(form).OfType(Of DevExpress.XtraEditors.TextEdit)().First(Function(e) e.Properties Is form.riTextComPort)
+        Dim editor = Descendants(form).OfType(Of DevExpress.XtraEditors.TextEdit)().First(Function(e) e.Properties Is form.riTextComPort)
         For Each typed In {"COM100", "/dev/ttyUSB0", "COMAB"}
             editor.Controls(0).Text = typed
             form.Close()
@@ -67,8 +67,4 @@ Public Class StartTests
         Assert.Equal("COM7", Registry.GetValue(ProductRegistryKey, "CommPort", ""))
         DBLockFileStream.Close()
     End Sub
-
-    Private Shared Function AllControls(parent As Control) As IEnumerable(Of Control)
-        Return parent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(AllControls(c)))
-    End Function
 End Class
