@@ -4,21 +4,7 @@ Imports System.Text.RegularExpressions
 ' The tests the simulated instrument holds, read from the plain text file its user writes, and
 ' each one encoded as the 12-frequency record (record version 210) that the program's
 ' BinaryTransfer.ParseSector12Freq reads. The format is told in the README and in
-' tests.example.txt beside this file:
-'
-'   test                           starts a test; then "key = value" lines, # starts a comment
-'   ear = R                        R or L
-'   type = DP                      DP or TE
-'   date = 2024-03-05 14:07:31     yyyy-MM-dd HH:mm:ss, years 2000 to 2099
-'   protocol = DP 4s               up to 10 characters
-'   outcome = pass                 pass, refer, bad, seal, pressure or none
-'   probe = PR1234567              up to 9 characters
-'   instrument = AB 1234567        up to 3 letters and a number of up to 7 digits
-'   name = 2                       the name slot (0 to 49) the test was taken under, or none
-'   peak = 82                      TE only: the stimulus peak level, dB
-'   freq = 2.0 65 55 10.5 -2 100 P DP: label (kHz, up to 3 characters), L1, L2, DP, noise floor
-'                                  (dB), blocks accepted (%), result (P, F or -); up to 12 lines
-'   freq = 1.5 12.0 -3.5 100 P     TE: label, TE, noise floor, blocks accepted, result
+' tests.example.txt beside this file.
 Public Class Frequency
     Public Label As String
     Public L1 As Double
