@@ -430,11 +430,12 @@ Namespace DevExpress.XtraGrid
         End Sub
 
         ' Keeps the position of the data source's CurrencyManager in the form (which a DataNavigator uses) on the
-        ' focused row; a change of the list itself moves that position by itself.
+        ' focused row's item; a change of the list itself moves that position by itself.
         Private Sub SyncCurrencyManager(row As Integer)
             Dim f As Form = FindForm()
             If row < 0 OrElse _dataSource Is Nothing OrElse f Is Nothing OrElse _inListChanged Then Return
             Try
+                If _shown IsNot Nothing Then row = _shown(row)
                 Dim cm As CurrencyManager = TryCast(f.BindingContext(_dataSource), CurrencyManager)
                 If cm IsNot Nothing AndAlso row < cm.Count AndAlso cm.Position <> row Then cm.Position = row
             Catch ex As Exception
