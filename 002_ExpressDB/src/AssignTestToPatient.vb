@@ -8,6 +8,7 @@ Imports ExpressDB.My.Resources
 
 Public Class AssignTestToPatient
     Private uow As UnitOfWork = Nothing
+    Private noNameSession As Session = Nothing
     Private NoNameResults As BindingList(Of Test) = Nothing
     Private downHitInfo As GridHitInfo = Nothing
     Private layoutFileName As String
@@ -30,6 +31,10 @@ Public Class AssignTestToPatient
             Debug.Print("Saving to " & fi.FullName)
         End If
         MainForm.RefreshAssignToPatientItem()
+        If noNameSession IsNot Nothing Then
+            noNameSession.Dispose()
+            noNameSession = Nothing
+        End If
         MainForm.RefreshViews()
     End Sub
 
@@ -72,9 +77,9 @@ Public Class AssignTestToPatient
         Me.Icon = GetBrandedIcon()
 
         Try
+            uow = New UnitOfWork()
             NoNameResults = New BindingList(Of Test)
             ShowUnassignedPatients()
-            uow = New UnitOfWork()
         Catch ex As Exception
             LogException(ex, True)
         End Try
@@ -118,7 +123,10 @@ Public Class AssignTestToPatient
         Finally
             ' The unit of work is disposed whether or not the commit succeeded, and the form
             ' closes either way.
-            uow.Dispose()
+            If uow IsNot Nothing Then
+                uow.Dispose()
+                uow = Nothing
+            End If
         End Try
         Me.Close()
     End Sub
@@ -269,7 +277,8 @@ Public Class AssignTestToPatient
         crit = DevExpress.Data.Filtering.CriteriaOperator.Parse("Patient = ?", MainForm.g_NO_NAME_OID)
         ' This replaces the designer collection with one on its own Session, filtered to tests
         ' stored under the no-name patient.
-        Me.XpCollNoNameResults = New DevExpress.Xpo.XPCollection(New DevExpress.Xpo.Session, GetType(Test), crit, New DevExpress.Xpo.SortProperty() {})
+        noNameSession = New DevExpress.Xpo.Session
+        Me.XpCollNoNameResults = New DevExpress.Xpo.XPCollection(noNameSession, GetType(Test), crit, New DevExpress.Xpo.SortProperty() {})
         Me.XpCollNoNameResults.LoadingEnabled = True
         Me.XpCollPatients.Criteria = DevExpress.Data.Filtering.CriteriaOperator.Parse("Oid <> ?", MainForm.g_NO_NAME_OID)
         Me.XpCollPatients.LoadingEnabled = True
@@ -288,7 +297,10 @@ Public Class AssignTestToPatient
         Catch ex As Exception
             LogException(ex, True)
         Finally
-            uow.Dispose()
+            If uow IsNot Nothing Then
+                uow.Dispose()
+                uow = Nothing
+            End If
         End Try
         Me.Close()
     End Sub

@@ -321,6 +321,7 @@ Public Class PatientsTests
         form.iAssignToPatient.PerformClick()
         Assert.Single(StoredPatient("Jones").Tests)
         Assert.Single(Stored(Of Test)("Patient.UnNamed = True"))
+        Assert.Equal(2, answered.Count)
         Assert.True(form.iAssignToPatient.Enabled)
         form.Close()
     End Sub
