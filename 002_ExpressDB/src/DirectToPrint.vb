@@ -66,6 +66,7 @@ Public Class DirectToPrint
         theWatchdogTimer = New System.Timers.Timer
         ' The timer fires at most once per Start.
         theWatchdogTimer.AutoReset = False
+        theWatchdogTimer.SynchronizingObject = form
         AddHandler theWatchdogTimer.Elapsed, AddressOf OnTimedEvent
 
         thePort = MSComm1
@@ -363,13 +364,13 @@ Public Class DirectToPrint
             Debug.Print(msg)
             TranslatedMessage = String.Format(My.Resources.InstrTestsPrintedOn, test0.InstrumentSerial, ResultCount, LabelPrinterSettings.PrinterName)
             alert.Show(theMainForm, BrandedProductName, TranslatedMessage)
+            BackgroundWorker1.RunWorkerAsync(TransferCommand.SetFlagAndPowerOff)
         Else
             msg = $"Unable to find label printer. Please select a printer."
             TranslatedMessage = String.Format(My.Resources.UnableToFindLabelPrinter, MainForm.iUseLabelPrinter.Caption)
             DevExpress.XtraEditors.XtraMessageBox.Show(TranslatedMessage, BrandedProductName)
+            BackgroundWorker1.RunWorkerAsync(TransferCommand.PowerOff)
         End If
-
-        BackgroundWorker1.RunWorkerAsync(TransferCommand.SetFlagAndPowerOff)
     End Sub
     Private Sub BackgroundWorker1_RunWorkerCompleted(ByVal sender As Object, ByVal e As System.ComponentModel.RunWorkerCompletedEventArgs) Handles BackgroundWorker1.RunWorkerCompleted
 
@@ -480,6 +481,7 @@ Public Class DirectToPrint
                             Else
                                 Dim msg = $"Error: NewTests.Count ({NewTests.Count})<> ResultCount ({ResultCount})"
                                 Debug.Print(msg)
+                                BackgroundWorker1.RunWorkerAsync(TransferCommand.PowerOff)
                                 TrcSource.TraceEvent(TraceEventType.Error, TrEvtNo.STATUS, msg)
                             End If
                         Else
@@ -637,7 +639,7 @@ Public Class DirectToPrint
     End Sub
 
     ''' <summary>
-    ''' This runs on a thread-pool thread, because theWatchdogTimer has no SynchronizingObject.
+    ''' This runs on the UI thread, because theWatchdogTimer's SynchronizingObject is the main form.
     ''' </summary>
     Private Sub OnTimedEvent(ByVal sender As Object, ByVal e As ElapsedEventArgs)
         Dim msg = $"watchdog timer tripped ({theWatchdogTimer.Interval} msec)"
@@ -802,6 +804,7 @@ Public Class DirectToPrint
                 If FTDIDriverVersion = 0UL Then
                     ftdiDev = theFtdi.GetDriverVersion(FTDIDriverVersion)
                     If ftdiDev <> CType(0, FT_STATUS) Then
+                        theFtdi.Close()
                         Throw New Exception(ftdiDev.ToString())
                     End If
                     TrcSource.TraceEvent(TraceEventType.Information, TrEvtNo.CONDITION, "FTDI Driver version {0:X}", FTDIDriverVersion)
@@ -811,6 +814,7 @@ Public Class DirectToPrint
                 ' timeout is 0.
                 ftdiDev = theFtdi.SetTimeouts(1500, 0)
                 If ftdiDev <> CType(0, FT_STATUS) Then
+                    theFtdi.Close()
                     Throw New Exception(ftdiDev.ToString())
                 End If
                 ftdiDev = theFtdi.SetBaudRate(115200)
