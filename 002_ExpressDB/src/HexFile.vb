@@ -36,6 +36,7 @@ Public Class HexFile
             Return False
         End Try
 
+        Try
         While reader.EndOfStream = False
             Dim line = reader.ReadLine().Trim().ToUpper()
 
@@ -49,7 +50,9 @@ Public Class HexFile
             lineCount += 1
         End While
 
-        reader.Close()
+        Finally
+            reader.Close()
+        End Try
         Return True
     End Function
 
