@@ -74,6 +74,11 @@ Public Class HexRecord
             myData(index) = bytesArray(index + 4)
         Next
 
+        If (bytesLen - 5) <> myDataLen Then
+            valid = False
+            Return False
+        End If
+
         ' The checksum is recomputed from the parsed fields and compared with the last byte in the
         ' file.
         myChecksum = calculateChecksum(Me)
