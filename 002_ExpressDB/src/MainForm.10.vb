@@ -119,7 +119,7 @@ Partial Public Class MainForm
 
     Private Sub iExportTestsToSpreadsheet_ItemClick(sender As Object, e As ItemClickEventArgs) Handles iExportTestsToSpreadsheet.ItemClick
         Cursor.Current = Cursors.WaitCursor
-        Dim frm As New Spreadsheet
+        Using frm As New Spreadsheet
         ' A False result means there is nothing to show; an empty collection is reported to the
         ' user separately below.
         If CreateTestCollection(frm.tests) = False Then
@@ -140,6 +140,7 @@ Partial Public Class MainForm
         Catch ex As Exception
             LogException(ex, True)
         End Try
+        End Using
         Cursor.Current = Cursors.Default
     End Sub
 
@@ -495,8 +496,8 @@ Partial Public Class MainForm
 
             ' Lock names come from the database name, for example "C:\Data\Tests.mdb" gives
             ' "C:\Data\Tests.lock" and "C:\Data\Tests.lock.txt".
-            Dim lockFileName As String = CurrentDatabaseFileName.Replace(".mdb", ".lock")
-            Dim lockText As String = CurrentDatabaseFileName.Replace(".mdb", ".lock.txt")
+            Dim lockFileName As String = IO.Path.ChangeExtension(CurrentDatabaseFileName, ".lock")
+            Dim lockText As String = IO.Path.ChangeExtension(CurrentDatabaseFileName, ".lock.txt")
 
             ' The text file is opened first with FileShare.None, so a second instance fails here
             ' with an IOException before it touches the .lock file, and it lands in the branch

@@ -516,6 +516,7 @@ Public Class PatientsTests
         Dim first = form.GetCurrentDatabaseFileName()
         Dim copy = Path.Combine(home, "copy.mdb")
         Dim fresh = Path.Combine(home, "fresh.mdb")
+        Dim upperCase = Path.Combine(home, "UPPER.MDB")
 
         ' New onto an existing file (once the file dialog's own overwrite question is answered), or
         ' Open of the open database, is refused.
@@ -538,6 +539,14 @@ Public Class PatientsTests
         form.iNew.PerformClick()
         form = Restart(form)
         Assert.Equal(fresh, form.GetCurrentDatabaseFileName().Replace("\", "/"))
+        Assert.True(Stored(Of Patient)().Single().UnNamed)
+
+        ' A database whose extension is upper case gets lock files of its own.
+        WhenFileDialog(upperCase)
+        form.iNew.PerformClick()
+        form = Restart(form)
+        Assert.Equal(upperCase, form.GetCurrentDatabaseFileName().Replace("\", "/"))
+        Assert.True(File.Exists(Path.Combine(home, "UPPER.lock")))
         Assert.True(Stored(Of Patient)().Single().UnNamed)
 
         WhenFileDialog(first)
