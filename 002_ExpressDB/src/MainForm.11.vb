@@ -346,8 +346,7 @@ Partial Public Class MainForm
 
             Try
                 ' A connection string is built only when both the current and the chosen file
-                ' names are present. Otherwise MergeFileName stays empty when the data layer is
-                ' requested.
+                ' names are present. Otherwise MergeFileName stays empty and the merge stops.
                 If Not String.IsNullOrEmpty(CurrentDatabaseFileName) And Not String.IsNullOrEmpty(.FileName) Then
                     CurrentFileInfo = New FileInfo(CurrentDatabaseFileName)
                     MergeFileInfo = New FileInfo(.FileName)
@@ -363,26 +362,31 @@ Partial Public Class MainForm
                 End If
             Catch ex As Exception
                 LogException(ex, True)
+                Return
             End Try
+            If String.IsNullOrEmpty(MergeFileName) Then Return
             Dim sdl As SimpleDataLayer = Nothing
+            Dim MergeDataUow As UnitOfWork = Nothing
+            Dim ActiveMagUow As UnitOfWork = Nothing
             Try
                 ' SchemaOnly lets XPO update the table schema of an existing file but not create a
                 ' new database. Objects to release later are returned through toDispose.
                 sdl = XpoDefault.GetDataLayer(MergeFileName, Nothing, DevExpress.Xpo.DB.AutoCreateOption.SchemaOnly, toDispose)
             Catch ex As Exception
                 LogException(ex, True)
+                Return
             End Try
             Try
                 Dim criteria As CriteriaOperator = CriteriaOperator.Parse("UnNamed = True")
 
-                Dim MergeDataUow As UnitOfWork = New UnitOfWork(sdl)
+                MergeDataUow = New UnitOfWork(sdl)
                 ' With no data layer argument this unit of work uses the default XPO data layer,
                 ' which is the currently open database.
-                Dim ActiveMagUow As UnitOfWork = New UnitOfWork
+                ActiveMagUow = New UnitOfWork
                 'Load the unnamed patient from the MergeDB and the ActiveDB
                 Dim MergeUnnamedPatient As Patient = CType(MergeDataUow.FindObject(GetType(Patient), criteria), Patient)
                 Dim ActiveUnnamedPatient As Patient = CType(ActiveMagUow.FindObject(GetType(Patient), criteria), Patient)
-                If MergeUnnamedPatient Is Nothing Then
+                If MergeUnnamedPatient Is Nothing OrElse ActiveUnnamedPatient Is Nothing Then
                     errstring = "Database is missing unnamed patient"
                     XtraMessageBox.Show(errstring, BrandedProductName)
                     LogMessage(errstring, TraceEventType.Error)
@@ -442,6 +446,15 @@ Partial Public Class MainForm
                 RefreshViews()
             Catch ex As Exception
                 LogException(ex, True)
+            Finally
+                If MergeDataUow IsNot Nothing Then MergeDataUow.Dispose()
+                If ActiveMagUow IsNot Nothing Then ActiveMagUow.Dispose()
+                If sdl IsNot Nothing Then sdl.Dispose()
+                If toDispose IsNot Nothing Then
+                    For Each d As IDisposable In toDispose
+                        d.Dispose()
+                    Next
+                End If
             End Try
         End With
     End Sub
@@ -520,11 +533,13 @@ Partial Public Class MainForm
                 Dim MyRectangles(0 To rl.Count - 1) As Rectangle
                 rl.CopyTo(MyRectangles)
                 If gt.RectangleIsFilled Then
-                    Dim b As New SolidBrush(gt.Rectangle_Color)
-                    g.FillRectangles(b, MyRectangles)
+                    Using b As New SolidBrush(gt.Rectangle_Color)
+                        g.FillRectangles(b, MyRectangles)
+                    End Using
                 Else
-                    Dim p As New Pen(gt.Rectangle_Color, 2.0F)
-                    g.DrawRectangles(p, MyRectangles)
+                    Using p As New Pen(gt.Rectangle_Color, 2.0F)
+                        g.DrawRectangles(p, MyRectangles)
+                    End Using
                 End If
             End If
 
@@ -541,6 +556,7 @@ Partial Public Class MainForm
                 ' the point, so its bottom clears the point by a quarter height: 4 px for a 16 px
                 ' image.
                 g.DrawImage(bmp, CSng(pt.Point.X - bmp.Width / 2), CSng(pt.Point.Y - (bmp.Height * 5 / 4)), CSng(bmp.Width), CSng(bmp.Height))
+                bmp.Dispose()
             End If
         Next
     End Sub

@@ -109,6 +109,8 @@ Namespace DevExpress.Xpo
     End Class
 
     Public Class SimpleDataLayer
+        Implements IDisposable
+
         Public ReadOnly Property ConnectionProvider As AccessConnectionProvider
 
         Friend Sub New(provider As AccessConnectionProvider)
@@ -121,6 +123,10 @@ Namespace DevExpress.Xpo
                 Return Nothing
             End Get
         End Property
+
+        ''' <summary>Nothing to release: the provider opens its file only while it reads or writes.</summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
     End Class
 
     Public Class XPBaseObject
