@@ -432,16 +432,18 @@ Partial Public Class MainForm : Inherits DevExpress.XtraBars.Ribbon.RibbonForm
             ' Prepare the graphics to draw. Set the smoothing mode to smooth the shapes outline.
             g.SmoothingMode = SmoothingMode.HighQuality
             Dim drawColor As Color = Me.ForeColor
-            Dim pen As Pen = New Pen(drawColor, 1.5)
-            Dim rectWidth As Integer = 14
-            Dim rect As New Rectangle(1, 1, rectWidth, rectWidth)
-            g.DrawRectangle(pen, rect)
+            Using pen As Pen = New Pen(drawColor, 1.5)
+                Dim rectWidth As Integer = 14
+                Dim rect As New Rectangle(1, 1, rectWidth, rectWidth)
+                g.DrawRectangle(pen, rect)
+            End Using
             If e.Series.CheckedInLegend Then
                 ' Draw the shape with markers inside the image.
-                Dim brush As Brush = New SolidBrush(drawColor)
-                Dim rectWidth2 As Integer = 4
-                Dim rect2 As New Rectangle(rectWidth2, rectWidth2, 8, 8)
-                g.FillRectangle(brush, rect2)
+                Using brush As Brush = New SolidBrush(drawColor)
+                    Dim rectWidth2 As Integer = 4
+                    Dim rect2 As New Rectangle(rectWidth2, rectWidth2, 8, 8)
+                    g.FillRectangle(brush, rect2)
+                End Using
             End If
         Finally
             If Not IsNothing(g) Then
