@@ -10,6 +10,8 @@ Imports System.IO.Ports
 Partial Public Class MainForm
     Inherits DevExpress.XtraBars.Ribbon.RibbonForm
 
+    Private recentTestsSession As Session
+
 
     Public Sub PopulateCommPortList()
         Dim Ports As String() = SerialPort.GetPortNames()
@@ -36,7 +38,7 @@ Partial Public Class MainForm
                 iCommPort.EditValue = item
             End If
 
-            ComboxItems.Add(item)
+            ComboxItems.Add(itemDescription)
         Next
 
     End Sub
@@ -308,7 +310,9 @@ Partial Public Class MainForm
 
                 ' Show only this patient's tests flagged as recently uploaded.
                 Dim oCriteria As CriteriaOperator = CriteriaOperator.Parse("Patient = ? AND IsRecentlyUploaded = TRUE", patient.Oid)
-                Me.XpCollTests = New XPCollection(New Session, GetType(Test), oCriteria)
+                Dim previousSession As Session = recentTestsSession
+                recentTestsSession = New Session
+                Me.XpCollTests = New XPCollection(recentTestsSession, GetType(Test), oCriteria)
                 If XpCollTests.Count = 0 Then
                     GridControlTests.DataSource = Nothing
                     CleanUpFrequency()
@@ -333,6 +337,9 @@ Partial Public Class MainForm
                         ShowFrequencyData(MemoFrequencies, test)
                     End If
 
+                End If
+                If previousSession IsNot Nothing Then
+                    previousSession.Dispose()
                 End If
             End If
         Catch ex As Exception
