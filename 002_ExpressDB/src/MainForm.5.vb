@@ -25,6 +25,8 @@ Imports System.Diagnostics
 Partial Public Class MainForm
     Inherits DevExpress.XtraBars.Ribbon.RibbonForm
 
+    Private testsGridSession As Session
+
     Private Sub LocalizeViews()
         ' Forces GridControl1 to finish initializing so its view and columns exist before captions
         ' are set on them.
@@ -293,10 +295,10 @@ Partial Public Class MainForm
             myString = String.Format(" " & My.Resources.Resources.Unnamed)
         End If
         ' The name is rewritten only when it differs from the mode-dependent value, so the patient
-        ' list reloads only on a real change. The new name is saved by the commit at the end of
-        ' this method.
+        ' list reloads only on a real change. The new name is committed before the list reloads.
         If placeholderPatient.LastName <> myString Then
             placeholderPatient.LastName = myString
+            unitOfwork.CommitChanges()
             XpCollPatients.Reload()
 
         End If
@@ -361,7 +363,9 @@ Partial Public Class MainForm
                     Dim BOx1 As New BinaryOperator("Patient", patientobject.Oid, BinaryOperatorType.Equal)
                     ' The tests are reloaded from a new Session filtered on this patient's Oid, so
                     ' the grid shows only that patient's tests.
-                    XpCollTests = New XPCollection(New Session, GetType(Test), BOx1)
+                    Dim oldTestsSession As Session = testsGridSession
+                    testsGridSession = New Session
+                    XpCollTests = New XPCollection(testsGridSession, GetType(Test), BOx1)
 
                     GridControlTests.BeginUpdate()
                     Try
@@ -373,6 +377,7 @@ Partial Public Class MainForm
                     Finally
                         GridControlTests.EndUpdate()
                     End Try
+                    If oldTestsSession IsNot Nothing Then oldTestsSession.Dispose()
 
                     If XpCollTests.Count <> 0 Then
                         'automatically select latest test
