@@ -21,15 +21,16 @@ Partial Public Class MainForm
             Dim rand As Integer = rnd.Next(0, 30)
             Dim newpats As Integer = rand + 10000 - 1
             Dim PatientCount As Integer
+            Dim added As Integer
 
 
 
-            Dim uow As New UnitOfWork
+            Using uow As New UnitOfWork
 
             Debug.Print("Adding patients")
 
             ' The loop runs from rand to rand + 9999, always 10000 passes, the count that
-            ' NEW_PATIENTS reports. For example, rand = 7 gives i = 7 to 10006, and the random
+            ' NEW_PATIENTS names. For example, rand = 7 gives i = 7 to 10006, and the random
             ' start makes names differ between batches.
             For i As Integer = rand To newpats
                 PatientCount += 1
@@ -78,12 +79,14 @@ Partial Public Class MainForm
                     ' Each patient is committed with its tests as its own transaction. A failure
                     ' is logged and the loop goes on to the next patient.
                     uow.CommitTransaction()
+                    added += 1
                 Catch ex As Exception
                     LogException(ex, True)
                 End Try
 
 
             Next
+            End Using
 
             ribbonStatusBar.Text = ""
 
@@ -91,7 +94,7 @@ Partial Public Class MainForm
             XpCollPatients.Reload()
             XpCollRecentPatients.Reload()
 
-            XtraMessageBox.Show(Me, String.Format("Added {0} new patients", NEW_PATIENTS), BrandedProductName)
+            XtraMessageBox.Show(Me, String.Format("Added {0} new patients", added), BrandedProductName)
         Catch ex As Exception
             LogException(ex, True)
         End Try
@@ -297,8 +300,6 @@ Partial Public Class MainForm
                     s(5) = CStr(IIf(linear, String.Format("{0:f1}", dpf.SNRToPlot), String.Format("{0:f0}", dpf.SNR)))
                     s(6) = outcome
 
-                    Table.Rows.Add(s)
-
 
                     If (Not linear And (dpf.FrequencyValue < 10)) Then
                         If (dpf.PercentBlockAccept <= 0) Then
@@ -333,6 +334,8 @@ Partial Public Class MainForm
                             s2 = String.Format("{0,4:f0}{1,4:f0}{2,4:f0}{3,7:f1}{4,7:f1}{5,7:f1}{6,4}", dpf.FrequencyValue, p1, p2, dpf.DPTEEmissionsToPlot, dpf.NFToPlot, dpf.SNRToPlot, outcome)
                         End If
                     End If
+
+                    Table.Rows.Add(s)
 
                     editor.EditValue += s2 + vbNewLine
                 End If
@@ -425,7 +428,7 @@ Partial Public Class MainForm
         ChartDPTE.DataSource = t.Frequencies
         ChartSNR.DataSource = t.Frequencies
 
-        ChartDPTE.Titles(0).Text = IIf(t.TestType < 1, My.Resources.Resources.TEOAETransientDashEvokedOtoacousticEmissionTestReport, My.Resources.Resources.DPOAEDistortionDashProductOtoacousticEmissionTestReport)
+        ChartDPTE.Titles(0).Text = IIf(t.TestType < 0, My.Resources.Resources.TEOAETransientDashEvokedOtoacousticEmissionTestReport, My.Resources.Resources.DPOAEDistortionDashProductOtoacousticEmissionTestReport)
         ChartSNR.Titles(0).Text = My.Resources.Resources.SignaltoNoiseRatio
 
         ChartSNR.SmallChartText.Text = My.Resources.Resources.IncreaseChartSize
