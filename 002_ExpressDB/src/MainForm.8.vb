@@ -317,6 +317,7 @@ Partial Public Class MainForm
             values = GridViewTests.GetSelectedRows()
             ' Ear changes are handled for a single selected test only.
             If values.Length <> 1 Then
+                e.Cancel = True
                 Exit Sub
             End If
             If DialogResult.Cancel = DevExpress.XtraEditors.XtraMessageBox.Show(My.Resources.Resources.Areyousureyouwanttochangethisrecord, BrandedProductName, MessageBoxButtons.OKCancel) Then

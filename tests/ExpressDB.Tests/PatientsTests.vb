@@ -387,6 +387,17 @@ Public Class PatientsTests
         Pick(OpenEditor(form.GridControl1, form.colScreeningStatus, RowOf(form.GridViewPatients, "Smith")), 1)
         Assert.Equal("1"c, StoredPatient("Smith").ScreeningStatus)
         Assert.Equal(3, answered.Count)
+
+        ' With two tests selected, the ear is not changed: no question, no audit row.
+        SelectPatient(form, Stored(Of Patient)("UnNamed = True").Single().LastName)
+        ClickCell(grid, form.colEar, 0)
+        form.GridViewTests.SelectRow(1)
+        Raise(grid, "OnKeyDown", New KeyEventArgs(Keys.F2))
+        Pick(form.GridViewTests.ActiveEditor, 1)
+        ClickCell(grid, form.colTestDate, 1)
+        Assert.Equal(3, answered.Count)
+        Assert.Equal({"R"c, "L"c}, Stored(Of Test)("Patient.UnNamed = True").OrderBy(Function(t) t.TestDate).Select(Function(t) t.Ear))
+        Assert.Single(Stored(Of AuditEarChange)())
         form.Close()
     End Sub
 
