@@ -1183,11 +1183,13 @@ Module Module1
         Dim availableIncomingPorts As List(Of String) = New List(Of String)
 
 
-        Dim client As BluetoothClient = New BluetoothClient
-        Dim btdevinfos() As BluetoothDeviceInfo =
-            client.DiscoverDevices(255, theDiscoveryOption.m_authenticated,
-            theDiscoveryOption.m_remembered, theDiscoveryOption.m_unknown,
-            theDiscoveryOption.m_discoOnly)
+        Dim btdevinfos() As BluetoothDeviceInfo
+        Using client As BluetoothClient = New BluetoothClient
+            btdevinfos =
+                client.DiscoverDevices(255, theDiscoveryOption.m_authenticated,
+                theDiscoveryOption.m_remembered, theDiscoveryOption.m_unknown,
+                theDiscoveryOption.m_discoOnly)
+        End Using
 
         For Each btdevinfo As BluetoothDeviceInfo In btdevinfos
             ' Matched by substring of the device name.
@@ -1383,6 +1385,7 @@ Module Module1
     Public Function AcquireExclusiveIO(ByRef msg As String) As Boolean
         AcquireExclusiveIO = False
         msg = ""
+        Dim owned As Boolean = False
         Try
             Dim tmp As Boolean = False
 
@@ -1402,11 +1405,12 @@ Module Module1
                         Throw New Exception("AcquireExclusiveIO synchronization problem: Mutex time-out.")
                     End If
                 End If
+                owned = True
                 ' Named, non-persisted mapping shared by every process that opens IO_MEMORY_FILE.
                 ' It exists only while some process holds a handle, so mmf is kept in this module
                 ' field for as long as the claim must survive. A fresh mapping is all zeros, which
                 ' ReadString reads as a zero-length string, meaning nobody holds the database.
-                mmf = MemoryMappedFile.CreateOrOpen(IO_MEMORY_FILE, 1000)
+                If mmf Is Nothing Then mmf = MemoryMappedFile.CreateOrOpen(IO_MEMORY_FILE, 1000)
 
                 Using mStream As MemoryMappedViewStream = mmf.CreateViewStream
                     Dim reader As System.IO.BinaryReader = New System.IO.BinaryReader(mStream)
@@ -1432,11 +1436,12 @@ Module Module1
         Finally
             ' The mutex guards only the read-then-write of the slot. Exclusive access itself is
             ' the non-empty string left in the mapping, not ownership of the mutex.
-            mTex.ReleaseMutex()
+            If owned Then mTex.ReleaseMutex()
         End Try
     End Function
 
     Public Sub ReleaseExclusiveIO()
+        Dim owned As Boolean = False
         Try
             If mTex Is Nothing Then
                 ' Requires an earlier AcquireExclusiveIO in this process, which creates both mTex
@@ -1449,6 +1454,7 @@ Module Module1
             If Not mTex.WaitOne(IO_MUTEX_TIMEOUT) Then
                 Throw New Exception("ReleaseExclusiveIO synchronization problem: Mutex time-out.")
             End If
+            owned = True
             Dim result As Boolean = False
 
             Using mStream As MemoryMappedViewStream = mmf.CreateViewStream
@@ -1472,7 +1478,7 @@ Module Module1
             ' Log exception
             LogException(ex)
         Finally
-            If mTex IsNot Nothing Then mTex.ReleaseMutex()
+            If owned Then mTex.ReleaseMutex()
         End Try
     End Sub
 

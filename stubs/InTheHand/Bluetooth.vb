@@ -18,10 +18,16 @@ Namespace InTheHand.Net.Sockets
     End Class
 
     Public Class BluetoothClient
+        Implements IDisposable
+
         Public Function DiscoverDevices(maxDevices As Integer, authenticated As Boolean, remembered As Boolean,
                                         unknown As Boolean, discoverableOnly As Boolean) As BluetoothDeviceInfo()
             Return New BluetoothDeviceInfo() {}
         End Function
+
+        ''' <summary>Nothing to release: no radio socket is opened.</summary>
+        Public Sub Dispose() Implements IDisposable.Dispose
+        End Sub
     End Class
 
 End Namespace
