@@ -6,6 +6,9 @@ Imports DevExpress.XtraEditors
 Imports DevExpress.XtraEditors.Controls
 Public Class PatientInfo
 
+    ' Set by SavePatientInformation once the changes are committed.
+    Private patientSaved As Boolean = False
+
     Private Sub PatientInfo_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         Try
@@ -78,6 +81,7 @@ Public Class PatientInfo
     Private Sub SavePatientInformation(DisposeDialog As Boolean, p As Patient)
 
         Dim uow As UnitOfWork = Nothing
+        patientSaved = False
 
         Try
 
@@ -113,7 +117,11 @@ Public Class PatientInfo
             o.BirthWeight = CType(BirthWeightSpinEdit.EditValue, UInt16)
             o.Stage = CType(StageEdit.EditValue, Char)
             o.MultiCode = CType(BirthOrderEdit.EditValue, Char)
-            o.NurseryType = CType(NurseryTypeEdit.EditValue, Char)
+            If TypeOf (NurseryTypeEdit.EditValue) Is DBNull Then
+                o.NurseryType = Nothing
+            Else
+                o.NurseryType = CType(NurseryTypeEdit.EditValue, Char)
+            End If
 
             ' The physician's HTID and name are copied into the patient record; no reference to
             ' the Physician object is kept.
@@ -169,6 +177,7 @@ Public Class PatientInfo
             ' Nothing reaches the database until this commit; an exception before it logs and
             ' leaves the dialog open with no changes saved.
             uow.CommitChanges()
+            patientSaved = True
 
             ' Reload the main patient list after the commit so the main views show the saved
             ' record.
@@ -239,7 +248,8 @@ Public Class PatientInfo
                     ' be reused. A separate Session queries the database, not this form's
                     ' collection.
                     Dim filter As CriteriaOperator = CriteriaOperator.Parse("PatientID = ? AND GCRecord IS NULL", PatientIDTextEdit.Text)
-                    Dim SpecificPatients As XPCollection = New XPCollection(New Session, GetType(Patient), filter)
+                    Using s As Session = New Session
+                    Dim SpecificPatients As XPCollection = New XPCollection(s, GetType(Patient), filter)
                     For Each p As Patient In SpecificPatients
                         ' The record being edited is skipped by Oid so it does not clash with its
                         ' own ID.
@@ -248,6 +258,7 @@ Public Class PatientInfo
                             Return False
                         End If
                     Next
+                    End Using
 
                 Catch ex As Exception
                     ' A failed lookup is logged and validation carries on, so the save is not
@@ -337,6 +348,7 @@ Public Class PatientInfo
 
             If Not ValidateData(p) Then Exit Sub
             SavePatientInformation(False, CType(PatientCollection.Object(0), Patient))
+            If Not patientSaved Then Exit Sub
 
             ' A blank patient replaces the saved one so the next save creates a new record and the
             ' duplicate check no longer matches the old Oid.
