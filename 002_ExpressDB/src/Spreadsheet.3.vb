@@ -592,7 +592,8 @@ Partial Public Class Spreadsheet : Inherits DevExpress.XtraEditors.XtraForm
                         Dim PatientIDCriteria As CriteriaOperator =
                             CriteriaOperator.Parse("PatientID = ? AND GCRecord IS NULL", PatientID)
                         ' Retrieve patient ID and last name
-                        Dim PatientIDSL As XPCollection = New XPCollection(New Session(), GetType(Patient),
+                        Using PatientIDSession As New Session()
+                        Dim PatientIDSL As XPCollection = New XPCollection(PatientIDSession, GetType(Patient),
                                                                            PatientIDCriteria)
                         For Each ptF As Patient In PatientIDSL
                             ' PatientToImport is never Nothing here: PatientID is set only in an
@@ -604,6 +605,7 @@ Partial Public Class Spreadsheet : Inherits DevExpress.XtraEditors.XtraForm
                                 BlockImport = True
                             End If
                         Next
+                        End Using
 
                         ' Now test with all previously imported patient ID
                         If ImportedPatientIDs.Contains(PatientID) Then
@@ -618,6 +620,7 @@ Partial Public Class Spreadsheet : Inherits DevExpress.XtraEditors.XtraForm
 
                 Catch ex As Exception
                     LogException(ex, True)
+                    BlockImport = True
                 End Try
             End If
         End If
