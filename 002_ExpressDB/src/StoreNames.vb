@@ -141,6 +141,9 @@ Public Class StoreNames
             Dim listOfOids As List(Of Integer) = New List(Of Integer)
             For Index As Integer = 0 To patientCollection.Count - 1
                 Dim thisPatient As Patient = CType(patientCollection.Object(Index), Patient)
+                If thisPatient.Oid = MainForm.g_NO_NAME_OID Then
+                    Continue For
+                End If
                 listOfOids.Add(thisPatient.Oid)                'Add current list of patients on StoreNames screen to list
             Next
 
@@ -576,9 +579,10 @@ Public Class StoreNames
     Private Sub GridView1_CustomDrawEmptyForeground(ByVal sender As System.Object, ByVal e As DevExpress.XtraGrid.Views.Base.CustomDrawEventArgs) Handles GridView1.CustomDrawEmptyForeground
 
         Dim hintText As String = String.Concat(My.Resources.Resources.DragPatientsHint1, vbCrLf, vbCrLf, My.Resources.Resources.DragPatientsHint2)
-        Dim hintFont As New Font("Tahoma", 10, FontStyle.Bold)
-        Dim r As New RectangleF(e.Bounds.Left + 5, e.Bounds.Top + 5, e.Bounds.Width - 5, e.Bounds.Height - 5)
-        e.Graphics.DrawString(hintText, hintFont, Brushes.Black, r)
+        Using hintFont As New Font("Tahoma", 10, FontStyle.Bold)
+            Dim r As New RectangleF(e.Bounds.Left + 5, e.Bounds.Top + 5, e.Bounds.Width - 5, e.Bounds.Height - 5)
+            e.Graphics.DrawString(hintText, hintFont, Brushes.Black, r)
+        End Using
     End Sub
 
     Private Sub ClearListButton_Click(ByVal sender As Object, ByVal e As EventArgs) Handles ClearListButton.Click
