@@ -280,8 +280,8 @@ Partial Public Class Utility
                 ElseIf bytesread <> 256 Then
                     Throw New Exception("ReflashDSP: expected " & DSP_PAGE_SIZE & ", read " & bytesread & " when reading binary image")
                 End If
-                For k = 0 To DSP_PAGE_SIZE
-                    If DSPBuffer(DSPSector) <> &HFF Then
+                For k = 0 To DSP_PAGE_SIZE - 1
+                    If DSPBuffer(k) <> &HFF Then
                         DSPSectorIsUsed(DSPSector) = True
                         Exit For
                     End If
@@ -316,8 +316,8 @@ Partial Public Class Utility
     End Sub
     ''' <summary>
     ''' Reads the whole image into DSPDataBuffer, then flags each 64 KiB sector holding any byte
-    ''' other than 0xFF. The sector scan reads all 16 sectors, so the buffer must hold at least
-    ''' 16 * 65536 = 1,048,576 bytes.
+    ''' other than 0xFF. The sector scan stops at the end of the buffer, so a sector that lies
+    ''' wholly past the image is left unused.
     ''' </summary>
     Private Sub ReadPagesFromImageFast(ByRef DSPDataBuffer() As Byte, ByRef DSPSectorIsUsed() As Boolean)
         'to maximize the performance of the slow interface, the whole binary image is read into one buffer
@@ -352,6 +352,7 @@ Partial Public Class Utility
         For DSPSector = 0 To 15
             DSPSectorIsUsed(DSPSector) = False
             For k = 0 To &HFFFF
+                If k + DSPSector * DSP_SECTOR_SIZE >= DSPDataBuffer.Length Then Exit For
                 If DSPDataBuffer(k + DSPSector * DSP_SECTOR_SIZE) <> 255 Then
                     DSPSectorIsUsed(DSPSector) = True
                     Exit For
@@ -573,6 +574,7 @@ Partial Public Class Utility
                     fun15_read_flash_page(Port, j, k, SectorBytes258, bw)
                     ComparePage(SectorBytes258, j, k)
                     NumberOfPagesDone = NumberOfPagesDone + 1
+                    ProgressPercent = (100 * NumberOfPagesDone) / NumberOfPages
                     bw.ReportProgress(ProgressPercent, New WorkerNotificationType(WorkerNotificationType.ShowShortMessage, My.Resources.VerifyingMainboardFirmware))
                 Next
             End If
@@ -1324,6 +1326,7 @@ Partial Public Class Utility
             FromMSPByte = Port.ReadByte()
         Catch ex As Exception
             Dim eMessage As String = ex.Message
+            Throw
         End Try
         Return FromMSPByte
     End Function
@@ -1443,7 +1446,7 @@ Partial Public Class Utility
             Debug.Print("Waiting for CyclePort")
         Loop
 
-        If SecondsLeft = 0 Then
+        If Not FoundInList Then
             msg = String.Format(My.Resources.FailedToLocateFTDIDevice, 15)
             Throw New Exception(msg)
         End If
