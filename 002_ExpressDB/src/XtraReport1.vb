@@ -836,8 +836,8 @@ Public Class XtraReport1
             t.SortByFrequency()
             t.SetValuesToDisplay()
             ' TestType 0 or above uses the DP layout with L1/L2 columns, and a negative TestType
-            ' uses the TE layout. The title in Detail_BeforePrint splits at 1 instead, so the two
-            ' thresholds differ.
+            ' uses the TE layout. The title in Detail_BeforePrint splits at 0 as well, so the two
+            ' thresholds match.
             If t.TestType >= 0 Then
                 s &= String.Format("{0,6}{1,4}{2,4}{3,6}{4,6}{5,6}" & System.Environment.NewLine & System.Environment.NewLine,
                                    "   F2", "  L1", "  L2", "   DP", "NF", "  SNR")
@@ -952,7 +952,7 @@ Public Class XtraReport1
         End If
         useThisTest = True
 
-        If (t.TestType < 1) Then
+        If (t.TestType < 0) Then
             Me.XrLabelTestTitle.Text = (My.Resources.Resources.TEOAETransientDashEvokedOtoacousticEmissionTestReport)
             XrChartDPTE.Series("DPTE").LegendText = My.Resources.Resources.TE
         Else
