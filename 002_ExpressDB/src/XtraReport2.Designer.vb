@@ -389,7 +389,7 @@ Partial Class XtraReport2
         Me.XrChartSNR.Diagram = XyDiagram2
         Me.XrChartSNR.Legend.AlignmentHorizontal = CType(resources.GetObject("XrChartSNR.Legend.AlignmentHorizontal"), DevExpress.XtraCharts.LegendAlignmentHorizontal)
         Me.XrChartSNR.Legend.AlignmentVertical = CType(resources.GetObject("XrChartSNR.Legend.AlignmentVertical"), DevExpress.XtraCharts.LegendAlignmentVertical)
-        Me.XrChartDPTE.Legend.EnableAntialiasing = DevExpress.Utils.DefaultBoolean.[True]
+        Me.XrChartSNR.Legend.EnableAntialiasing = DevExpress.Utils.DefaultBoolean.[True]
         Me.XrChartSNR.Legend.Border.Visibility = DevExpress.Utils.DefaultBoolean.[False]
         Me.XrChartSNR.Legend.Direction = DevExpress.XtraCharts.LegendDirection.LeftToRight
         Me.XrChartSNR.Legend.EquallySpacedItems = False
