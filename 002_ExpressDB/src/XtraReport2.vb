@@ -357,8 +357,9 @@ Public Class XtraReport2
         End If
 
 
-        ' With no frequencies the text stays as it was.
+        ' With no frequencies the text is cleared.
         If currentTest.Frequencies.Count = 0 Then
+            Me.XrLFreq.Text = String.Empty
             Return
         End If
 
