@@ -455,7 +455,10 @@ InvalidValue:
 
     Private Sub riStageTest_EditValueChanging_1(sender As Object, e As ChangingEventArgs) Handles riStageTest.EditValueChanging
         Dim rowsSelected() As Integer = Me.GridViewTests.GetSelectedRows
-        If rowsSelected.Length <> 1 Then Exit Sub
+        If rowsSelected.Length <> 1 Then
+            e.Cancel = True
+            Exit Sub
+        End If
         Try
             ' Cancelling keeps the previous stage in the cell.
             If DialogResult.Cancel = XtraMessageBox.Show(My.Resources.Resources.Areyousureyouwanttochangethisrecord, BrandedProductName, MessageBoxButtons.OKCancel) Then
@@ -472,7 +475,10 @@ InvalidValue:
 
     Private Sub riScreeningStateEdit_EditValueChanging(sender As Object, e As ChangingEventArgs) Handles riScreeningStateEdit.EditValueChanging
         Dim rowsSelected() As Integer = Me.GridViewPatients.GetSelectedRows
-        If rowsSelected.Length <> 1 Then Exit Sub
+        If rowsSelected.Length <> 1 Then
+            e.Cancel = True
+            Exit Sub
+        End If
         Dim selectedPatient As Patient = CType(Me.GridViewPatients.GetRow(rowsSelected(0)), Patient)
 
         Try
