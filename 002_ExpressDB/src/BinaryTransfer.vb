@@ -175,12 +175,12 @@ Partial Module BinaryTransfer
         End If
         Dim intReadBackArray(252) As Byte
         ' True means a mismatch was found; the loop stops before the next sector.
-        Dim readBackMatch As Boolean = False 'indicates that there was a readback error
+        Dim readBackMismatch As Boolean = False 'indicates that there was a readback error
         strFirstPattern = "☆★"
         strSecondPattern = "★☆"
         nextByteValue = strFirstPattern
         For intCurrentSector = 0 To intNumberSectors - 1
-            If readBackMatch Then
+            If readBackMismatch Then
                 Exit For
             End If
 
@@ -204,7 +204,7 @@ Partial Module BinaryTransfer
             Dim j As Integer
             For j = 0 To 251
                 If (mbytSector(j) <> intReadBackArray(j)) Then
-                    readBackMatch = True
+                    readBackMismatch = True
                     Dim msg() As String = {"readback error, sector ", CStr(intCurrentSector), " expected ", CStr(mbytSector(j)), " received ", CStr(intReadBackArray(j)), ", position ", CStr(j)}
                     Debug.Print(String.Concat(msg))
 
@@ -221,7 +221,7 @@ Partial Module BinaryTransfer
             End If
         Next
         Threading.Thread.Sleep(100)
-        If readBackMatch Then
+        If readBackMismatch Then
             strMessage = My.Resources.Resources.EOSectorReadbackFailedNames
             Debug.Print(strMessage)
             lngSendNumberSectors(0) = &H0 'set up to fail
@@ -233,7 +233,7 @@ Partial Module BinaryTransfer
         End If
         thePort.Write(lngSendNumberSectors, 0, 1) '{&HF} means success {&H0} means failure
 
-        If readBackMatch Then
+        If readBackMismatch Then
             Throw New Exception(strMessage)
         End If
     End Sub
