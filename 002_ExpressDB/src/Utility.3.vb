@@ -853,8 +853,8 @@ Partial Public Class Utility
 
         Dim actualProgrammedLength As Integer = Integer.MinValue
 
-        Dim needsManualReboot As Boolean = False
-        ' Programming below runs only when needsManualReboot is True: at once if PIC functions
+        Dim picFunctionsAvailable As Boolean = False
+        ' Programming below runs only when picFunctionsAvailable is True: at once if PIC functions
         ' are present, otherwise only if they are present after the manual restart and
         ' program-mode entry.
         If Not pic_functions_available(Port, bw) Then
@@ -863,15 +863,15 @@ Partial Public Class Utility
             MsgBox(My.Resources.ManualReset)
             EnterRemoteProgramMode(Port, bw)
             ShowStringOnLCD(Port, "Updating" & vbLf & "Main" & vbLf & "Board" & vbLf & "Firmware", bw)
-            needsManualReboot = pic_functions_available(Port, bw)
+            picFunctionsAvailable = pic_functions_available(Port, bw)
         Else
-            needsManualReboot = True
+            picFunctionsAvailable = True
         End If
 
         ' The RTC time is read before programming and written back advanced by the PC-measured
         ' duration. For example, 10:00:00 with 95 s of programming is written back as
         ' 10:01:35.
-        If needsManualReboot Then
+        If picFunctionsAvailable Then
             'Record current time and get RTC time
             Dim TimeOnRTCStart As DateTime = read_rtc_time(Port, bw)
             Dim PCTimeStart As DateTime = DateTime.Now
