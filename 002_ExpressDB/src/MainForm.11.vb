@@ -504,7 +504,7 @@ Partial Public Class MainForm
         Dim p2 As DevExpress.XtraCharts.ControlCoordinates = Diagram.DiagramToPoint(series.Points.Item(1).Argument, series.Points.Item(1).Values(0))
         ' Pixel gap between the first two arguments times the bar width fraction. For example,
         ' points 80 px apart with BarWidth 0.6 give 48.
-        Dim halfwidth As Integer = CInt((p2.Point.X - p1.Point.X) * view.BarWidth)
+        Dim barPixelWidth As Integer = CInt((p2.Point.X - p1.Point.X) * view.BarWidth)
 
         Dim DB0 As DevExpress.XtraCharts.ControlCoordinates = Diagram.DiagramToPoint(series.Points.Item(0).Argument, 0.0)
         Dim DB10 As DevExpress.XtraCharts.ControlCoordinates = Diagram.DiagramToPoint(series.Points.Item(0).Argument, 10.0)
@@ -527,7 +527,7 @@ Partial Public Class MainForm
             Dim pt As DevExpress.XtraCharts.ControlCoordinates = Diagram.DiagramToPoint(sp.Argument, sp.Values.Item(0))
             ' Create a list of displaced rectangles starting from the bar chart position and going down.
             Dim rl As New List(Of Rectangle)
-            CreateStackedRectangles(pt, halfwidth, DB0, dbheight, rl, 2)
+            CreateStackedRectangles(pt, barPixelWidth, DB0, dbheight, rl, 2)
             If rl.Count > 0 Then
                 ' FillRectangles and DrawRectangles take an array, not a list.
                 Dim MyRectangles(0 To rl.Count - 1) As Rectangle
