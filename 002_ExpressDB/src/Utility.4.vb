@@ -474,12 +474,12 @@ Partial Public Class Utility
     ''' </summary>
     Public Sub write_i2c_eeprom_bulk(ByVal port As SerialPort, ByVal startWordAddr As UInteger, ByVal data() As UInteger, ByVal bw As BackgroundWorker)
         'instruction uses the normal write buffer of up to 65536-3 bytes, hence up to 16384-1 words can be written at once
-        Dim byteCount As Integer = data.Length 'number of words
+        Dim wordCount As Integer = data.Length 'number of words
 
-        If byteCount <= 0 Then Exit Sub
-        Dim buff((byteCount * 4) - 1) As Byte
+        If wordCount <= 0 Then Exit Sub
+        Dim buff((wordCount * 4) - 1) As Byte
 
-        For i As Integer = 0 To byteCount - 1
+        For i As Integer = 0 To wordCount - 1
             ' Only the low 24 bits of each word are stored.
             buff(i * 4) = (data(i) >> 16) And 255
             buff(i * 4 + 1) = (data(i) >> 8) And 255
@@ -488,7 +488,7 @@ Partial Public Class Utility
             buff(i * 4 + 3) = 255
         Next
         ' An empty array has already returned without sending anything.
-        fun55_gen_write_i2c(port, I2C_ADDR_EEPROM, 2, startWordAddr * 4, byteCount * 4, buff, bw)
+        fun55_gen_write_i2c(port, I2C_ADDR_EEPROM, 2, startWordAddr * 4, wordCount * 4, buff, bw)
     End Sub
     ''' <summary>
     ''' Uses the same function 19 as fun19_write_cmos: a raw address byte, then a raw data byte,
