@@ -752,16 +752,16 @@ Partial Public Class Utility
         'new pic interface requires DSP firmware newer than 1.03.05
         Dim DSPVersionMajor As UInt32
         Dim DSPVersionMinor As UInt32
-        Dim NewPICVersion As Version
+        Dim ReportedDSPVersion As Version
 
         executeFunction(Port, 9, bw)
         DSPFirmwareCodeVersion = GetWord(Port, bw)
         DSPVersionMajor = DSPFirmwareCodeVersion \ 100
         DSPVersionMinor = DSPFirmwareCodeVersion Mod 100
-        NewPICVersion = New Version(DSPVersionMajor, DSPVersionMinor)
-        Dim LongVersion As New Version(LAST_DSP_VERSION_MAJOR_NO_PIC_FN, LAST_DSP_VERSION_MINOR_NO_PIC_FN)
+        ReportedDSPVersion = New Version(DSPVersionMajor, DSPVersionMinor)
+        Dim LastVersionWithoutPICFunctions As New Version(LAST_DSP_VERSION_MAJOR_NO_PIC_FN, LAST_DSP_VERSION_MINOR_NO_PIC_FN)
         ' The comparison is strict, so 103.05 itself has no PIC functions.
-        pic_presence = NewPICVersion > LongVersion
+        pic_presence = ReportedDSPVersion > LastVersionWithoutPICFunctions
 
         Return pic_presence
     End Function
