@@ -750,28 +750,28 @@ Public Class DirectToPrint
     ' returns Nothing if no OAE instrument found
     Public Function GetLiveUSBComport() As String
         Dim DevsC As UInt32 = 0
-        Dim ftdiDev As FT_STATUS = CType(0, FT_STATUS)
+        Dim ftdiStatus As FT_STATUS = CType(0, FT_STATUS)
         Dim LiveComport As String = ""
         Dim theFtdi = New FTDI()
 
         ' Zero means the library version has not been read yet. It is read and traced once per
         ' process.
         If FTDILibraryVersion = 0UL Then
-            ftdiDev = theFtdi.GetLibraryVersion(FTDILibraryVersion)
-            If ftdiDev <> CType(0, FT_STATUS) Then
-                Throw New Exception(ftdiDev.ToString())
+            ftdiStatus = theFtdi.GetLibraryVersion(FTDILibraryVersion)
+            If ftdiStatus <> CType(0, FT_STATUS) Then
+                Throw New Exception(ftdiStatus.ToString())
             End If
             TrcSource.TraceEvent(TraceEventType.Information, TrEvtNo.CONDITION, "FTDI Library version {0:X}", FTDILibraryVersion)
         End If
 
-        ftdiDev = theFtdi.GetNumberOfDevices(DevsC)
+        ftdiStatus = theFtdi.GetNumberOfDevices(DevsC)
         ' FT_STATUS 0 is FT_OK. With no FTDI devices attached, the result is Nothing.
-        If ftdiDev = CType(0, FT_STATUS) Then
+        If ftdiStatus = CType(0, FT_STATUS) Then
             If DevsC = 0 Then
                 Return Nothing
             End If
         Else
-            Throw New Exception(String.Format(My.Resources.FailedToObtainNumberOfDevices, ftdiDev.ToString()))
+            Throw New Exception(String.Format(My.Resources.FailedToObtainNumberOfDevices, ftdiStatus.ToString()))
         End If
 
         Dim ftdiDeviceList As FT_DEVICE_INFO_NODE() = New FT_DEVICE_INFO_NODE(-1) {}
@@ -779,9 +779,9 @@ Public Class DirectToPrint
         ' 1 nodes. For example, 2 devices give 3 slots. GetDeviceList needs at least DevsC
         ' entries.
         ReDim Preserve ftdiDeviceList(DevsC)
-        ftdiDev = theFtdi.GetDeviceList(ftdiDeviceList)
-        If ftdiDev <> CType(0, FT_STATUS) Then
-            Throw New Exception(String.Format(My.Resources.FailedToGetfDeviceList, ftdiDev.ToString()))
+        ftdiStatus = theFtdi.GetDeviceList(ftdiDeviceList)
+        If ftdiStatus <> CType(0, FT_STATUS) Then
+            Throw New Exception(String.Format(My.Resources.FailedToGetfDeviceList, ftdiStatus.ToString()))
         End If
 
         For devIndex As UInt16 = 0 To CType(DevsC - 1, UInt16)
@@ -796,36 +796,36 @@ Public Class DirectToPrint
             If (ftdiDeviceList(devIndex).Description = "EROSCAN" Or ftdiDeviceList(devIndex).Description = "GSI OAE" Or
                 ftdiDeviceList(devIndex).Description = "Belvono Renbevio OAE Screener" Or ftdiDeviceList(devIndex).Description = "OtoRead") And
                 ftdiDeviceList(devIndex).SerialNumber.StartsWith("erX") Then
-                ftdiDev = theFtdi.OpenByLocation(ftdiDeviceList(devIndex).LocId)
-                If ftdiDev <> CType(0, FT_STATUS) Then
-                    Throw New Exception(String.Format(My.Resources.FailedToOpenDevice, ftdiDev.ToString()))
+                ftdiStatus = theFtdi.OpenByLocation(ftdiDeviceList(devIndex).LocId)
+                If ftdiStatus <> CType(0, FT_STATUS) Then
+                    Throw New Exception(String.Format(My.Resources.FailedToOpenDevice, ftdiStatus.ToString()))
                 End If
 
                 If FTDIDriverVersion = 0UL Then
-                    ftdiDev = theFtdi.GetDriverVersion(FTDIDriverVersion)
-                    If ftdiDev <> CType(0, FT_STATUS) Then
+                    ftdiStatus = theFtdi.GetDriverVersion(FTDIDriverVersion)
+                    If ftdiStatus <> CType(0, FT_STATUS) Then
                         theFtdi.Close()
-                        Throw New Exception(ftdiDev.ToString())
+                        Throw New Exception(ftdiStatus.ToString())
                     End If
                     TrcSource.TraceEvent(TraceEventType.Information, TrEvtNo.CONDITION, "FTDI Driver version {0:X}", FTDIDriverVersion)
                 End If
 
                 ' This sets a read timeout of 1500 ms for the two-byte probe below. The write
                 ' timeout is 0.
-                ftdiDev = theFtdi.SetTimeouts(1500, 0)
-                If ftdiDev <> CType(0, FT_STATUS) Then
+                ftdiStatus = theFtdi.SetTimeouts(1500, 0)
+                If ftdiStatus <> CType(0, FT_STATUS) Then
                     theFtdi.Close()
-                    Throw New Exception(ftdiDev.ToString())
+                    Throw New Exception(ftdiStatus.ToString())
                 End If
-                ftdiDev = theFtdi.SetBaudRate(115200)
-                If ftdiDev <> CType(0, FT_STATUS) Then
+                ftdiStatus = theFtdi.SetBaudRate(115200)
+                If ftdiStatus <> CType(0, FT_STATUS) Then
                     theFtdi.Close()
-                    Throw New Exception(ftdiDev.ToString())
+                    Throw New Exception(ftdiStatus.ToString())
                 End If
 
-                ftdiDev = theFtdi.GetCOMPort(LiveComport)
+                ftdiStatus = theFtdi.GetCOMPort(LiveComport)
                 ' An empty COM name counts as a failure, like a bad status.
-                If ftdiDev <> CType(0, FT_STATUS) Or LiveComport.Length = 0 Then
+                If ftdiStatus <> CType(0, FT_STATUS) Or LiveComport.Length = 0 Then
                     theFtdi.Close()
                     Throw New Exception(My.Resources.FailedToObtainPortName)
                 End If
@@ -834,18 +834,18 @@ Public Class DirectToPrint
                 ' An instrument counts as live only if it sends 2 bytes within the 1500 ms
                 ' read timeout set above. Otherwise its handle is closed and the search goes
                 ' on with the next device.
-                ftdiDev = theFtdi.Read(piBuffer, 2, pulBytesRead)
+                ftdiStatus = theFtdi.Read(piBuffer, 2, pulBytesRead)
 
-                If ftdiDev <> CType(0, FT_STATUS) Then
+                If ftdiStatus <> CType(0, FT_STATUS) Then
                     theFtdi.Close()
-                    Throw New Exception(ftdiDev.ToString())
+                    Throw New Exception(ftdiStatus.ToString())
                 End If
                 If pulBytesRead = 2 Then
                     ' The D2XX handle is closed before returning, so the same COM port can
                     ' then be opened through SerialPort.
-                    ftdiDev = theFtdi.Close()
-                    If ftdiDev <> CType(0, FT_STATUS) Then
-                        Throw New Exception(String.Format(My.Resources.FailedToCloseDevice, ftdiDev.ToString()))
+                    ftdiStatus = theFtdi.Close()
+                    If ftdiStatus <> CType(0, FT_STATUS) Then
+                        Throw New Exception(String.Format(My.Resources.FailedToCloseDevice, ftdiStatus.ToString()))
                     End If
                     Return LiveComport
                 End If
