@@ -205,7 +205,7 @@ Partial Public Class MainForm
         Dim uow As UnitOfWork = Nothing
         Try
             If (GridViewPatients.IsFocusedView) Then
-                Dim patientsTest As String
+                Dim patientsWarning As String
                 Dim patientsToDeleteIndexes As Integer() = GridViewPatients.GetSelectedRows()
                 If patientsToDeleteIndexes Is Nothing Then
                     Exit Sub
@@ -229,11 +229,11 @@ Partial Public Class MainForm
                 ' Exactly one deletable patient uses the singular text. Any other count, zero
                 ' included, uses the plural text.
                 If numberOfPatientsSelected = 1 Then
-                    patientsTest = String.Format(My.Resources.Resources.YouAreAboutToDeletePatient, patientListMessage)
+                    patientsWarning = String.Format(My.Resources.Resources.YouAreAboutToDeletePatient, patientListMessage)
                 Else
-                    patientsTest = String.Format(My.Resources.Resources.YouAreAboutToDeletePatients, numberOfPatientsSelected, patientListMessage)
+                    patientsWarning = String.Format(My.Resources.Resources.YouAreAboutToDeletePatients, numberOfPatientsSelected, patientListMessage)
                 End If
-                If (XtraMessageBox.Show(patientsTest, My.Resources.Resources.Warning, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) <> DialogResult.Yes) Then
+                If (XtraMessageBox.Show(patientsWarning, My.Resources.Resources.Warning, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) <> DialogResult.Yes) Then
                     Exit Sub
                 End If
                 StoreNames.RemoveNameList()
@@ -270,8 +270,8 @@ Partial Public Class MainForm
                 If testsToDeleteIndexes.Length > 1 Then
                     numberOfTestsToDeleteQualifier = String.Format(My.Resources.Resources.Xtests, testsToDeleteIndexes.Length)
                 End If
-                Dim TestsTest As String = String.Format(My.Resources.Resources.YouAreAboutToDeleteXTests, numberOfTestsToDeleteQualifier, testToDelete.Patient.FirstName, GetLastNameOrID(testToDelete.Patient))
-                If XtraMessageBox.Show(TestsTest, My.Resources.Resources.Warning, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) <> DialogResult.Yes Then
+                Dim testsWarning As String = String.Format(My.Resources.Resources.YouAreAboutToDeleteXTests, numberOfTestsToDeleteQualifier, testToDelete.Patient.FirstName, GetLastNameOrID(testToDelete.Patient))
+                If XtraMessageBox.Show(testsWarning, My.Resources.Resources.Warning, MessageBoxButtons.YesNo, MessageBoxIcon.Exclamation) <> DialogResult.Yes Then
                     Exit Sub
                 End If
                 uow = New UnitOfWork()
