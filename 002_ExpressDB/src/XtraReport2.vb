@@ -395,7 +395,7 @@ Public Class XtraReport2
 
             ' Flag bit 0 set means P1, P2 and TEPeak are stored times 256. Example: 16640 / 256
             ' prints as 65.
-            Dim bDataFilteredByReferencedInSystemState As Boolean = ((currentTest.Flags And &H1) <> 0)
+            Dim bHighResolution As Boolean = ((currentTest.Flags And &H1) <> 0)
 
 
             For freqIndex As Integer = 0 To currentTest.Frequencies.Count - 1
@@ -450,7 +450,7 @@ Public Class XtraReport2
                         ' The TE peak level appears only on the first row; the other rows leave
                         ' that column blank.
                         If (freqIndex = 0)
-                            fTEPeak = IIf(bDataFilteredByReferencedInSystemState, teTestFreq.TEPeak / 256.0, teTestFreq.TEPeak)
+                            fTEPeak = IIf(bHighResolution, teTestFreq.TEPeak / 256.0, teTestFreq.TEPeak)
                             strTEPeak = String.Format("{0:f0}", fTEPeak)
                         Else
                             strTEPeak = ""
