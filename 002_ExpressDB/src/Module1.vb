@@ -667,7 +667,7 @@ Module Module1
         Dim strAPID As String
         Dim HiTrackRecIndex As UInt16 = 0
         Dim Outcome As String
-        Dim strIsPassTestDate As Boolean = False
+        Dim usePatientOutcome As Boolean = False
         Dim Success As Boolean = False
 
         For index As Short = 0 To 1500 Step 1
@@ -678,7 +678,7 @@ Module Module1
         ' When its TestDate is MinValue and the patient's outcome lies between "A" and "Z", that
         ' outcome and UserOutcomeDate are exported instead of a test result.
         If theTest.Patient.UserOutcome >= "A" And theTest.Patient.UserOutcome <= "Z" And theTest.TestDate = Date.MinValue Then
-            strIsPassTestDate = True
+            usePatientOutcome = True
         End If
 
         ' Appending " " turns a Nothing property into a string so Trim cannot fail, and
@@ -794,7 +794,7 @@ Module Module1
         Outcome = "I"
         Dim DateTime1 As DateTime = theTest.TestDate
 
-        If strIsPassTestDate = True Then
+        If usePatientOutcome = True Then
             DateTime1 = theTest.Patient.UserOutcomeDate
             Outcome = theTest.Patient.UserOutcome
         ElseIf theTest.TestOutcome = 0 Then
