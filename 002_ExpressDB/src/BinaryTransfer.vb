@@ -313,7 +313,7 @@ Partial Module BinaryTransfer
     End Function
 
     Private Function ParseSector12Freq(ByRef SectorBuffer As UInt32(), ByRef theTestResults As TestResult(), ByRef ResultCount As Integer) As Boolean
-        Dim aVariable As UInt32
+        Dim earCode As UInt32
         Dim tmplo As Byte
         Dim tmphi As Byte
         Dim words As Byte
@@ -472,8 +472,8 @@ Partial Module BinaryTransfer
             tmplo = SectorBuffer(ProtocolName_index) And &HFF
             TestResultObject.FrequencyLabels(index) = ChrW(words) & ChrW(tmphi) & ChrW(tmplo)
         Next index
-        aVariable = (SectorBuffer(135) And &HFF00) / 256
-        TestResultObject.ear = ChrW(aVariable)
+        earCode = (SectorBuffer(135) And &HFF00) / 256
+        TestResultObject.ear = ChrW(earCode)
         If TestResultObject.TestType > 0 Then   ' P1, P2 for DP test
             ' Target levels are a fraction of 8388608 (2^23), converted to dB and offset by 92. A
             ' raw 8388608 gives 92, and 4194304 gives about 86 after rounding to Int32.
@@ -583,7 +583,7 @@ Partial Module BinaryTransfer
         Dim TestArray_index As Int16
         Dim ProtocolName_index As Int16
         Dim i As Int32
-        Dim aVariable As UInt32
+        Dim earCode As UInt32
         Dim errortext As String
         Dim TestResultObject As TestResult
         Dim InstChar1 As Char
@@ -738,8 +738,8 @@ Partial Module BinaryTransfer
             TestResultObject.FrequencyLabels(index) = ChrW(words) & ChrW(tmphi) & ChrW(tmplo)
         Next index
 
-        aVariable = (SectorBuffer(ear_index) And &HFF00) / 256
-        TestResultObject.ear = ChrW(aVariable)
+        earCode = (SectorBuffer(ear_index) And &HFF00) / 256
+        TestResultObject.ear = ChrW(earCode)
         If TestResultObject.TestType > 0 Then   ' P1, P2 for DP test
             TestResultObject.TargetP1 = 20 * Math.Log(SectorBuffer(TargetP_index) / 8388608, 10) + 92
             TestResultObject.TargetP2 = 20 * Math.Log(SectorBuffer(TargetP2_index) / 8388608, 10) + 92
