@@ -62,7 +62,7 @@ Public Class PhysicianInfo
 
     Private Sub PopulateGridsFromHT()
         Try
-            Dim nameToBeanFile As New FileInfo(HTProgramInfoFolder & "\screener.txt")
+            Dim screenerFile As New FileInfo(HTProgramInfoFolder & "\screener.txt")
 
             Dim list_full As FileInfo = New FileInfo(HTProgramInfoFolder & "\PEDNAMES.TXT")
             Dim BLTesterSource As New BindingList(Of NameCodeEntity)
@@ -71,7 +71,7 @@ Public Class PhysicianInfo
 
             Dim BLPhysicianSource As New BindingList(Of Physician)
             GridPhysicians.DataSource = BLPhysicianSource
-            ParseType1PickList(nameToBeanFile, BLTesterSource)
+            ParseType1PickList(screenerFile, BLTesterSource)
             ParsePhysicianPickList(list_full, BLPhysicianSource)
 
         Catch ex As Exception
