@@ -379,12 +379,12 @@ Partial Public Class MainForm
             DTPMode = DirectToPrinterMode.Printer
         Else
             Dim frmA As New PrintDialog
-            Dim qq As PrinterSettings = My.Settings.ActiveLabelPrinterSettings()
+            Dim savedLabelPrinterSettings As PrinterSettings = My.Settings.ActiveLabelPrinterSettings()
             ' The saved label printer is preselected only when it still resolves to a valid
             ' printer; otherwise the dialog starts on its default.
-            If qq IsNot Nothing Then
-                If qq.IsValid Then
-                    frmA.PrinterSettings = qq
+            If savedLabelPrinterSettings IsNot Nothing Then
+                If savedLabelPrinterSettings.IsValid Then
+                    frmA.PrinterSettings = savedLabelPrinterSettings
                 End If
             End If
             frmA.AllowPrintToFile = False
