@@ -457,10 +457,10 @@ Partial Public Class MainForm
                 dpFrequency.P2 = rnd.Next(30, 70) * 256
                 theFreq = dpFrequency
             End If
-            Dim twp = freqSL.Keys
+            Dim freqKeys = freqSL.Keys
             ' Keys hold the original positions in allFreq, so Keys(i) maps back to the i-th lowest
             ' surviving frequency.
-            theFreq.FrequencyValue = freqSL(twp(i))
+            theFreq.FrequencyValue = freqSL(freqKeys(i))
             theFreq.SNR = rnd.Next(-5, 32) * 256
             theFreq.DPTEEmissions = rnd.Next(2, 28) * 256
             ' NF is emissions minus SNR in the same ×256 units. For example 20×256 − 8×256 = 3072,
