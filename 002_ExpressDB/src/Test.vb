@@ -373,11 +373,11 @@ Public ReadOnly Property Frequencies() As XPCollection(Of Frequency)
                 freq.DPTEEmissionsToPlot = freq.DPTEEmissions / 256.0
                 'to make plots look a little bit fatter, if noise level is around whole number...
                 'things arounf whole numbers may be displayed as whole numbers by the thousand seperator
-                Dim asiodanger As Single = 1.0
+                Dim wholeUnit As Single = 1.0
                 ' Mod 1.0 gives the fractional part with the sign of the value, hence Math.Abs.
                 ' 12.04 has remainder 0.04 and becomes 11.99, and -3.05 becomes -3.10. Values just
                 ' below a whole number, such as 11.95, have remainder 0.95 and stay unchanged.
-                Dim remainder As Single = freq.DPTEEmissionsToPlot Mod asiodanger
+                Dim remainder As Single = freq.DPTEEmissionsToPlot Mod wholeUnit
                 If Math.Abs(remainder) < 0.1 Then
                     freq.DPTEEmissionsToPlot = freq.DPTEEmissionsToPlot - 0.05
                 End If
