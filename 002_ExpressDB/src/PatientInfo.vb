@@ -390,7 +390,7 @@ Public Class PatientInfo
         Dim cnt As NameCodeEntity = New NameCodeEntity
         cnt.HTCode = CType(pat.NurseryType, String)
 
-        UserOutcomeEdit.EditValue = CType(pat.UserOutcome, Char)
+        UserOutcomeEdit.EditValue = pat.UserOutcome
 
         ' A default Date (midnight of day one) means unset and is shown empty; the same applies to
         ' the other dates and time of birth.
@@ -419,10 +419,10 @@ Public Class PatientInfo
             BirthWeightSpinEdit.EditValue = Nothing
         End If
 
-        StageEdit.EditValue = CType(pat.Stage, Char)
-        BirthOrderEdit.EditValue = CType(pat.MultiCode, Char)
+        StageEdit.EditValue = pat.Stage
+        BirthOrderEdit.EditValue = pat.MultiCode
 
-        NurseryTypeEdit.EditValue = CType(pat.NurseryType, Char)
+        NurseryTypeEdit.EditValue = pat.NurseryType
 
         Dim foundPhys As Boolean = False
         Dim foundNT As Boolean = False
@@ -521,7 +521,7 @@ Public Class PatientInfo
             MotherDateOfBirthDateEdit.EditValue = Nothing
         End If
 
-        SexEdit.EditValue = CType(pat.Sex, Char)
+        SexEdit.EditValue = pat.Sex
 
         MemoEditNotes.EditValue = pat.Notes
 
