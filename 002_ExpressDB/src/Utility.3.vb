@@ -1511,7 +1511,7 @@ Partial Public Class Utility
 
             ' Both the prefix and the number must match.
             If verifiedPrefix = Val And verifiedNumber = NumVal Then
-                bw.ReportProgress(0, New WorkerNotificationType(WorkerNotificationType.ShowLongMessage, CStr("Serial number set to " & Prefix & NumberPart & " - turning device off.")))
+                bw.ReportProgress(0, New WorkerNotificationType(WorkerNotificationType.ShowLongMessage, "Serial number set to " & Prefix & NumberPart & " - turning device off."))
                 ' The power-off happens before closeConnection in Finally.
                 fun37_power_off(Port, bw)
             Else
@@ -1595,7 +1595,7 @@ Partial Public Class Utility
 
             ' A case-sensitive comparison of the full 9 characters.
             If serial.Equals(probeVerification) Then
-                bw.ReportProgress(0, New WorkerNotificationType(WorkerNotificationType.ShowLongMessage, CStr("Serial number set to " & serial & ".")))
+                bw.ReportProgress(0, New WorkerNotificationType(WorkerNotificationType.ShowLongMessage, "Serial number set to " & serial & "."))
             Else
                 msg = String.Format("Probe serial number '{0}' is different from  '{1}'", probeVerification, serial)
                 Throw New Exception(msg)
@@ -1652,7 +1652,7 @@ Partial Public Class Utility
             Threading.Thread.Sleep(100)
             fun37_power_off(Port, bw)
             Threading.Thread.Sleep(100)
-            bw.ReportProgress(0, New WorkerNotificationType(WorkerNotificationType.ShowLongMessage, CStr("Factory Reset Complete")))
+            bw.ReportProgress(0, New WorkerNotificationType(WorkerNotificationType.ShowLongMessage, "Factory Reset Complete"))
         Catch ecan As CancelledByUserException
             bw.ReportProgress(0, New WorkerNotificationType(WorkerNotificationType.ShowLongMessage, My.Resources.Canceled))
         Catch ex As Exception
