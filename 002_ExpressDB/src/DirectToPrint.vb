@@ -557,7 +557,7 @@ Public Class DirectToPrint
 
         If Not report1 Is Nothing Then
             ' The bindings are cleared so that the typed name is not replaced by bound data.
-            CType(report1.XrLLastName, DevExpress.XtraReports.UI.XRControl).DataBindings.Clear()
+            report1.XrLLastName.DataBindings.Clear()
 
             DTPNotification.SuspendTimer()
             result = dialog.ShowDialog()

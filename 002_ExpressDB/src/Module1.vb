@@ -958,7 +958,7 @@ Module Module1
         HITRACKRecord(HiTrackRecIndex) = 10 ' /* line feed */
 
 
-        binWriter.Write(HITRACKRecord, 0, CType(HiTrackRecIndex + 1, Integer))
+        binWriter.Write(HITRACKRecord, 0, HiTrackRecIndex + 1)
         ' Marked here, but these changes reach the database only through the caller's
         ' CommitChanges, which runs only when at least one record was written.
         theTest.Export = True

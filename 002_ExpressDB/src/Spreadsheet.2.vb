@@ -276,7 +276,7 @@ Partial Public Class Spreadsheet
             HighColumnIndex = col
         Else
             If theIntegerValue <> 0 Then
-                data(row, col) = CType(theIntegerValue, Object)
+                data(row, col) = theIntegerValue
             End If
         End If
 
