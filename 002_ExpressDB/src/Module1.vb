@@ -472,18 +472,16 @@ Module Module1
     ''' is compared as the one-character string '2'.
     ''' </summary>
     Private Function GetCriteraAll() As CriteriaOperator
-        Dim aCriteria As CriteriaOperator = CriteriaOperator.Parse(String.Format("Patient.ScreeningStatus = '{0}' AND Patient.Oid <> {1}",
+        Return CriteriaOperator.Parse(String.Format("Patient.ScreeningStatus = '{0}' AND Patient.Oid <> {1}",
                               CS_COMPLETED, MainForm.g_NO_NAME_OID))
-        Return aCriteria
     End Function
 
     ''' <summary>
     ''' Same set as GetCriteraAll, narrowed to tests whose Export flag is still False.
     ''' </summary>
     Private Function GetCriteraNew() As CriteriaOperator
-        Dim aCriteria As CriteriaOperator = CriteriaOperator.Parse(String.Format("Export = FALSE AND Patient.ScreeningStatus = '{0}' AND Patient.Oid <> {1}",
+        Return CriteriaOperator.Parse(String.Format("Export = FALSE AND Patient.ScreeningStatus = '{0}' AND Patient.Oid <> {1}",
                               CS_COMPLETED, MainForm.g_NO_NAME_OID))
-        Return aCriteria
     End Function
 
     ''' <summary>

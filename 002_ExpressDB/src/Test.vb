@@ -93,8 +93,7 @@ Public Class Test
     <Indexed()> _
     Public Property TestOutcome() As Short
         Get
-            Dim val = GetPropertyValue(Of Short)("TestOutcome")
-            Return val
+            Return GetPropertyValue(Of Short)("TestOutcome")
         End Get
         Set(ByVal value As Short)
             SetPropertyValue(Of Short)("TestOutcome", value)
