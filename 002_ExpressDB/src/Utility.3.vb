@@ -277,7 +277,7 @@ Partial Public Class Utility
                 ' erased-flash value.
                 If bytesread = 255 Then
                     DSPBuffer(255) = 255
-                ElseIf bytesread <> 256 Then
+                ElseIf bytesread <> DSP_PAGE_SIZE Then
                     Throw New Exception("ReflashDSP: expected " & DSP_PAGE_SIZE & ", read " & bytesread & " when reading binary image")
                 End If
                 For k = 0 To DSP_PAGE_SIZE - 1
