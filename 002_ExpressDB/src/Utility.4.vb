@@ -57,7 +57,7 @@ Partial Public Class Utility
         ' For example, reply bytes 00 00 02 give 2 * 256 + 0 = 512.
         ReportedDisplayBufferSize = reply_byte_array(2) * &H100 + reply_byte_array(1)
         ' The size must be 256 to 32768, so each packet fits in MSPBuffer.
-        If ReportedDisplayBufferSize < 256 Or ReportedDisplayBufferSize > 32768 Then Throw New Exception("Error: unexpected ReportedDisplayBufferSize received:  " & ReportedDisplayBufferSize)
+        If ReportedDisplayBufferSize < 256 Or ReportedDisplayBufferSize > MAX_OLED_BUFF_SIZE Then Throw New Exception("Error: unexpected ReportedDisplayBufferSize received:  " & ReportedDisplayBufferSize)
 
         MSPBuffer(0) = RemoteCallCommandCode.CMD_REFLASH_FAST
 
