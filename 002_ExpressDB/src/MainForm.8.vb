@@ -47,7 +47,7 @@ Partial Public Class MainForm
 
             ' Both limits are inclusive. Values from 0.75 through 8 get norms, and anything
             ' outside gets all four percentiles set to 0 but is still listed.
-            If dpFreq.FrequencyValue < BT_MIN_FREQUENCY Or dpFreq.FrequencyValue > 8 Then
+            If dpFreq.FrequencyValue < BT_MIN_FREQUENCY Or dpFreq.FrequencyValue > BT_MAX_FREQUENCY Then
                 dpFreq.BTNPercentile95 = 0
                 dpFreq.BTNPercentile90 = 0
                 dpFreq.BTNPercentile10 = 0
