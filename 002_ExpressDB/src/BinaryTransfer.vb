@@ -940,7 +940,7 @@ Partial Module BinaryTransfer
                             If DSPFirmwareVersion >= MIN_COLOUR_DSP_FIRMWARE_VERSION Then
                                 sendByteWithEcho(&H0, bw, thePort)
                                 sendByteWithEcho(&H1C, bw, thePort)
-                                u.SendWord(thePort, 17, bw)
+                                u.SendWord(thePort, I2C_INDEX_GRAPH_TYPE, bw)
                                 InstrumentGraphTypeSetting = CInt(GetWord(bw, thePort))
                             Else
                                 InstrumentGraphTypeSetting = 0
