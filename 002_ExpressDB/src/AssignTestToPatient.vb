@@ -179,7 +179,7 @@ Public Class AssignTestToPatient
                         Else
                             pat.Tests.Add(inUOWTst)
                             If pat.Oid <> MainForm.g_NO_NAME_OID Then
-                                pat.ScreeningStatus = "2"c
+                                pat.ScreeningStatus = CS_COMPLETED
                             End If
                             ' Removes the dragged object, not the unit-of-work copy, because
                             ' NoNameResults holds the objects from the other session.

@@ -1219,7 +1219,7 @@ EndTransfer:
                     End If
                 End If
                 If SelectedPatient.Oid <> MainForm.g_NO_NAME_OID Then  'this is a named patient
-                    SelectedPatient.ScreeningStatus = "2"c
+                    SelectedPatient.ScreeningStatus = CS_COMPLETED
                 End If
                 NewTest.IsRecentlyUploaded = True
                 NewTest.Ear = ts.ear

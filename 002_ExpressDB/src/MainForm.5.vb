@@ -120,16 +120,16 @@ Partial Public Class MainForm
 
 
         'screening status
-        Dim rS0 As New ImageComboBoxItem(My.Resources.Resources.NotScreened, "0"c, -1)
+        Dim rS0 As New ImageComboBoxItem(My.Resources.Resources.NotScreened, CS_NOT_SCREENED, -1)
         riScreeningStateEdit.Items.Add(rS0)
         riScreeningStateRecentEdit.Items.Add(rS0)
-        Dim rS1 As New ImageComboBoxItem(My.Resources.Resources.InProgress, "1"c, -1)
+        Dim rS1 As New ImageComboBoxItem(My.Resources.Resources.InProgress, CS_IN_PROGRESS, -1)
         riScreeningStateEdit.Items.Add(rS1)
         riScreeningStateRecentEdit.Items.Add(rS1)
-        Dim rS2 As New ImageComboBoxItem(My.Resources.Resources.Completed, "2"c, -1)
+        Dim rS2 As New ImageComboBoxItem(My.Resources.Resources.Completed, CS_COMPLETED, -1)
         riScreeningStateEdit.Items.Add(rS2)
         riScreeningStateRecentEdit.Items.Add(rS2)
-        Dim rS3 As New ImageComboBoxItem(My.Resources.Resources.Exported, "3"c, -1)
+        Dim rS3 As New ImageComboBoxItem(My.Resources.Resources.Exported, CS_EXPORTED, -1)
         riScreeningStateEdit.Items.Add(rS3)
         riScreeningStateRecentEdit.Items.Add(rS3)
 

@@ -529,7 +529,7 @@ Partial Public Class MainForm
                                     ' Any real patient that receives tests is set to screening
                                     ' status "2". The no-name patient keeps its status.
                                     If (newpatient.Oid <> g_NO_NAME_OID) Then
-                                        newpatient.ScreeningStatus = "2"c
+                                        newpatient.ScreeningStatus = CS_COMPLETED
                                     End If
                                 End If
                             Next i

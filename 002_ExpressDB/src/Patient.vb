@@ -16,7 +16,7 @@ Public Class Patient
 	Public Overrides Sub AfterConstruction()
 		MyBase.AfterConstruction()
 		If ScreeningStatus = ChrW(0) Then
-			ScreeningStatus = "0"c
+			ScreeningStatus = CS_NOT_SCREENED
 		End If
 	End Sub
 	<Indexed>

@@ -143,7 +143,7 @@ Public Class PatientInfo
             Else
                 o.UserOutcomeDate = CType(UserOutcomeDateDateEdit.EditValue, Date)
                 o.UserOutcome = CType(UserOutcomeEdit.EditValue, Char)
-                o.ScreeningStatus = "2"c
+                o.ScreeningStatus = CS_COMPLETED
             End If
 
             ' Facility fields are written only for HT export, and nursery type is assigned again

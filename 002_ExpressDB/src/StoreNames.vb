@@ -380,7 +380,7 @@ Public Class StoreNames
                     Dim Patient2 As Patient = CType(updateUOW.GetObjectByKey(GetType(Patient), thePatient.Oid), Patient)
                     If (Not Patient2 Is Nothing) Then   ' Patient2 is Nothing if patient is added 
                         If (Not Patient2.IsDeleted) Then
-                            Patient2.ScreeningStatus = "1"c
+                            Patient2.ScreeningStatus = CS_IN_PROGRESS
                             Debug.Print("Set CS_IN_PROGRESS for {0} {1}  Oid {2}", Patient2.FirstName, Patient2.LastName, Patient2.Oid)
 
                         End If
