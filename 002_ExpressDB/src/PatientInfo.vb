@@ -146,8 +146,7 @@ Public Class PatientInfo
                 o.ScreeningStatus = CS_COMPLETED
             End If
 
-            ' Facility fields are written only for HT export, and nursery type is assigned again
-            ' here so that DBNull becomes Nothing.
+            ' Facility fields are written only for HT export.
             If exportType = ExportSupported.HT Then
                 Dim f As Facility = CType(BirthFacilityEdit.EditValue, Facility)
                 If f Is Nothing Then
@@ -165,12 +164,6 @@ Public Class PatientInfo
                 Else
                     o.ScreeningSiteHTID = fs.FacilityHTID
                     o.ScreeningSiteName = fs.FacilityName
-                End If
-
-                If TypeOf (NurseryTypeEdit.EditValue) Is DBNull Then
-                    o.NurseryType = Nothing
-                Else
-                    o.NurseryType = CType(NurseryTypeEdit.EditValue, Char)
                 End If
             End If
 
