@@ -10,8 +10,6 @@ Imports System.IO.Ports
 Partial Public Class MainForm
     Inherits DevExpress.XtraBars.Ribbon.RibbonForm
 
-    Private recentTestsSession As Session
-
 
     Public Sub PopulateCommPortList()
         Dim Ports As String() = SerialPort.GetPortNames()
@@ -310,9 +308,9 @@ Partial Public Class MainForm
 
                 ' Show only this patient's tests flagged as recently uploaded.
                 Dim oCriteria As CriteriaOperator = CriteriaOperator.Parse("Patient = ? AND IsRecentlyUploaded = TRUE", patient.Oid)
-                Dim previousSession As Session = recentTestsSession
-                recentTestsSession = New Session
-                Me.XpCollTests = New XPCollection(recentTestsSession, GetType(Test), oCriteria)
+                Dim oldTestsSession As Session = testsGridSession
+                testsGridSession = New Session
+                Me.XpCollTests = New XPCollection(testsGridSession, GetType(Test), oCriteria)
                 If XpCollTests.Count = 0 Then
                     GridControlTests.DataSource = Nothing
                     CleanUpFrequency()
@@ -338,9 +336,7 @@ Partial Public Class MainForm
                     End If
 
                 End If
-                If previousSession IsNot Nothing Then
-                    previousSession.Dispose()
-                End If
+                If oldTestsSession IsNot Nothing Then oldTestsSession.Dispose()
             End If
         Catch ex As Exception
             LogException(ex, True)

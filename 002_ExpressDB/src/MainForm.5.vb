@@ -25,6 +25,7 @@ Imports System.Diagnostics
 Partial Public Class MainForm
     Inherits DevExpress.XtraBars.Ribbon.RibbonForm
 
+    ' The session of the tests grid's collection; the patients grids replace it on a new row.
     Private testsGridSession As Session
 
     Private Sub LocalizeViews()
