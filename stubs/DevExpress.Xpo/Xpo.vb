@@ -434,7 +434,8 @@ Namespace DevExpress.Xpo
 
         ''' <summary>
         ''' The objects whose reference of the association points at the owner: those stored so, and
-        ''' those of this session whose reference was set here, minus the ones moved away or deleted.
+        ''' those of this session whose reference was set here, minus the ones moved away or deleted,
+        ''' here or, once stored, in the store.
         ''' </summary>
         Friend Function AssociationList(owner As XPBaseObject, member As XPMemberInfo) As List(Of Object)
             Dim elementInfo = XPClassInfo.Get(member.ElementType)
@@ -446,7 +447,8 @@ Namespace DevExpress.Xpo
                 Next
             End If
             Return Identity(elementInfo.TableName).Values.Concat(NewObjects).
-                Where(Function(o) member.ElementType.IsInstanceOfType(o) AndAlso Not o.Deleted AndAlso back.Property.GetValue(o, Nothing) Is owner).
+                Where(Function(o) member.ElementType.IsInstanceOfType(o) AndAlso Not o.Deleted AndAlso back.Property.GetValue(o, Nothing) Is owner AndAlso
+                             (o.Key <= 0 OrElse Layer.ConnectionProvider.GetRow(elementInfo.TableName, o.Key) IsNot Nothing)).
                 Cast(Of Object)().ToList()
         End Function
 
