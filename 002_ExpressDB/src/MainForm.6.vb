@@ -284,6 +284,7 @@ Partial Public Class MainForm
                 Next
                 uow.Delete(testsToDelete)
                 uow.CommitChanges()
+                Me.XpCollTests.Reload()
 
                 RefreshViews()
 
@@ -313,6 +314,7 @@ Partial Public Class MainForm
                 Next
                 uow.Delete(recentTestsToDelete)
                 uow.CommitChanges()
+                Me.XpCollTests.Reload()
                 RefreshViews()
             Else
                 XtraMessageBox.Show(My.Resources.Resources.PleaseSelectPatientsOrTestsToDelete, BrandedProductName)

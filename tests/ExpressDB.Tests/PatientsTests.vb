@@ -290,7 +290,18 @@ Public Class PatientsTests
         form.iDeleteRecords.PerformClick()
         Assert.Equal(Res.YouAreAboutToDeleteAllRecentTests, answered.Last())
         Assert.Empty(Stored(Of Test)())
+        Assert.Equal(0, form.GridViewTests.RowCount)
         Assert.Equal(2, Stored(Of Patient)().Count)
+
+        ' A new recent test of the unnamed patient, deleted from the tests grid of the recent results.
+        Dim uow As New UnitOfWork()
+        AddTest(uow, uow.GetObjectByKey(Of Patient)(MainForm.g_NO_NAME_OID), "R"c, 13)
+        uow.CommitChanges()
+        form.RefreshViews()
+        ClickCell(form.GridControlTests, form.colTestDate, 0)
+        form.iDeleteRecords.PerformClick()
+        Assert.Empty(Stored(Of Test)())
+        Assert.Equal(0, form.GridViewTests.RowCount)
         form.Close()
     End Sub
 
